@@ -35,17 +35,44 @@ Public Class mdlDefinesT
         runModePdf = 3
         runModeHtml = 4
         runModeExcel = 35
+        runmodeSingleProc = -1          '単独モード
+        runmodeCtrlPrint = 2            'コントロール印刷（起動時は拒否）
+        runmodeConvPreview = 3          'コンバータ プレビュー（起動時は拒否）
+        runmodeConvPrint = 4            'コンバータ 印刷（起動時は拒否）
+        NONE = 0                        '印刷
+        PREVIEWMODE = 1                 'プレビュー
+        WORDMODE = 2
+        PDFMode = 3
+        INTERNETMODE = 4
+        HTML = 4
+        FULLMODE = 5
+        VPPRN = 6
+        RUNMODE_PRINT = 0
+        RUNMODE_PRTPVIEW = 1
+        RUNMODE_WORD = 2
+        RUNMODE_PDF = 3
+        RUNMODE_HTML = 4
+        RUNMODE_WORDCONV = 2
+        RUNMODE_EXCELCONV = 35
     End Enum
 
     Public Enum ENUM_FILETYPE
         originalFile = 0
         previewFile = 1
+        filetypeIsJam = 0               'SOGOオリジナルファイル（.prn）
+        PRNFILE = 0
+        filetypeIsCs = 1                '印刷ファイル
+        TXTFILE = 1
     End Enum
 
 
     Public Enum ENUM_FONTTYPEFACE
         fontSerif = 0
         fontGothic = 1
+        fontMincho = 0
+        FtfMincho = 0
+        FtfGothic = 1
+        FONT_MINCHO = 0
     End Enum
     Public Enum ENUM_LINESPACE
         linespcNarrow = 0                '狭い

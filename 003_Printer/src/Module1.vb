@@ -1276,6 +1276,53 @@ Partial Module Module1
         mtTxtCtrl.current = nCurLine + MD_N
     End Sub
 
+    '<DoMathContorol>-----------------------------------------------------------'
+    '   機能:  分数定義１行の出力（分子の下に横線、その下に分母）              '
+    '       入力                                                              '
+    '           nRow    : 定義の行数（1:分子 2:<LINE>か本文 3:分母）           '
+    '           nBox    : 定義の列数                                           '
+    '           BoxD    : 分数定義                                             '
+    '--------------------------------------------------------------------------'
+    Public Sub DoMathContorol(ByVal nRow As Short, ByVal nBox As Short, ByRef BoxD As String(,))
+        Dim doc As C1PrintDocument = mdlMain.frmPreview.c1PrintDocument1
+        Dim rt As RenderTable
+        Dim i As Short
+        Dim wCol As Double
+        Dim wTotal As Double = 0
+
+        ConFlush(doc)
+
+        ' 分数は２行（分子・分母）、本文は２行を結合して上下中央に置く
+        rt = New RenderTable
+        With rt
+            .Style.TextAlignVert = AlignVertEnum.Center
+            .Style.WordWrap = False
+            .Style.Padding.Left = New Unit(g_BaseWidth * mtTxtCtrl.Ind / gc_ChangeCharWidth, doc.DefaultUnit)
+            .Cols.Count = nBox
+            .Rows.Count = 2
+            For i = 1 To nBox
+                wCol = txtWidPro(nRow, i, BoxD) + g_BaseWidth
+                .Cols(i - 1).Width = New Unit(wCol, doc.DefaultUnit)
+                wTotal = wTotal + wCol
+                If BoxD(2, i) = "<LINE>" Then
+                    .Cells(0, i - 1).RenderObject = GetContent(BoxD(1, i), True)
+                    .Cells(1, i - 1).RenderObject = GetContent(BoxD(3, i), True)
+                    .Cells(0, i - 1).Style.TextAlignHorz = AlignHorzEnum.Center
+                    .Cells(1, i - 1).Style.TextAlignHorz = AlignHorzEnum.Center
+                    '横線
+                    .Cells(0, i - 1).Style.GridLines.Bottom = New LineDef(New Unit(1, UnitTypeEnum.Pixel), Color.Black)
+                Else
+                    .Cells(0, i - 1).SpanRows = 2
+                    .Cells(0, i - 1).RenderObject = GetContent(BoxD(2, i), True)
+                End If
+            Next
+            .Width = New Unit(wTotal + g_BaseWidth * mtTxtCtrl.Ind / gc_ChangeCharWidth, doc.DefaultUnit)
+        End With
+
+        m_Ra.Children.Add(rt)
+        NewBlockStart(doc)
+    End Sub
+
     '<DrwOutLine>--------------------------------------------------------------'
     '   機能:  アウトラインをカウントする                                     '
     '   来歴: 2000.7.6                                                        '
@@ -3511,6 +3558,30 @@ Partial Module Module1
         Dim wChar() As Char = {" "c, "　"c, ControlChars.Tab}
         Return wStr.TrimStart(wChar)
     End Function
+
+    '<SetBaseTextSize>----------------------------------------------------------'
+    '   機能:  基準文字（BASESIZE_TEXT, BASESIZE_TEXT_MULTI）の大きさを求める   '
+    '          g_Base*TextSize* はドキュメント上の大きさ、g_BaseGrp* は画面     '
+    '          （GDI）で計った大きさ。GetTextWidth/GetTextHeght はこの比で換算  '
+    '--------------------------------------------------------------------------'
+    Public Sub SetBaseTextSize()
+        Dim sGrp As SizeF
+        Dim sGrpMulti As SizeF
+
+        ' 比を 1 にしておくと GetTextWidth/GetTextHeght は GDI の値そのものを返す
+        g_BaseTextSize = New SizeF(1, 1)
+        g_BaseGrpTextSize = g_BaseTextSize
+        g_BaseTextSizeMulti = g_BaseTextSize
+        g_BaseGrpTextSizeMulti = g_BaseTextSize
+
+        sGrp = New SizeF(GetTextWidth(BASESIZE_TEXT, mtPageStyle.BaseFont, BaseFontSize), GetTextHeght(BASESIZE_TEXT, mtPageStyle.BaseFont, BaseFontSize))
+        sGrpMulti = New SizeF(GetTextWidth(BASESIZE_TEXT_MULTI, mtPageStyle.BaseFont, BaseFontSize), GetTextHeght(BASESIZE_TEXT_MULTI, mtPageStyle.BaseFont, BaseFontSize))
+
+        g_BaseGrpTextSize = sGrp
+        g_BaseGrpTextSizeMulti = sGrpMulti
+        g_BaseTextSize = New SizeF(GetTextWidth(BASESIZE_TEXT, mtPageStyle.BaseFont, BaseFontSize, True), sGrp.Height)
+        g_BaseTextSizeMulti = New SizeF(GetTextWidth(BASESIZE_TEXT_MULTI, mtPageStyle.BaseFont, BaseFontSize, True), sGrpMulti.Height)
+    End Sub
 
     Public Sub SetBaseLineSpace()
         Dim EmsFont As Font = New System.Drawing.Font("ＭＳ 明朝", 10)

@@ -22,6 +22,22 @@ Module mdlDefines
         OfficeVer_2016 = 16
     End Enum
 
+    '保存ダイアログの種類（OnExport）
+    Public Enum ENUM_SAVEMODE
+        savemodeHtml = 0
+        savemodePdf = 1
+        savemodeWord = 3
+        savemodeJss = 4             '*.prn と *.spf
+        savemodeEdit = 5            '*.prn
+        savemodeSpf = 6             '*.spf
+        Excel_Xlxs = 7
+    End Enum
+
+    Public Enum ENUM_WORDEXCEL
+        Defines_Word = 0
+        Defines_Excel = 1
+    End Enum
+
     'Secno 入力形式 + '-'
     Public g_strSecForm(1) As String
 

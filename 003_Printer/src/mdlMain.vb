@@ -107,6 +107,27 @@ Module mdlMain
         End If
     End Function
     ''' <summary>
+    ''' レジストリから WINWORD.EXE のパスを取得する。m = 1 は App Paths、m = 2 は Word 文書の
+    ''' 開くコマンド。見つからないときは "" を返す。
+    ''' </summary>
+    Private Function GetRegWinWord(ByVal m As Short) As String
+        Dim strKey As String
+        Dim hKey As Microsoft.Win32.RegistryKey
+
+        If m = 1 Then
+            strKey = "SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\Winword.exe"
+            hKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strKey)
+        Else
+            strKey = "Word.Document\shell\open\command"
+            hKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(strKey)
+        End If
+        GetRegWinWord = ""
+        If Not (hKey Is Nothing) Then
+            GetRegWinWord = CStr(hKey.GetValue("", ""))
+            hKey.Close()
+        End If
+    End Function
+    ''' <summary>
     ''' Other modes do nothing.
     ''' </summary>
     Public Sub Action()
