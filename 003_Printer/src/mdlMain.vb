@@ -564,8 +564,7 @@ L0:
         Dim fnum As Short
 
         strDrive = Path.GetPathRoot(g_strPrnFilePath)
-        strPwd = CurDir(strDrive.Substring(0, 1))
-        ChDrive(strDrive.Substring(0, 1))
+        strPwd = CurDir()
         ChDir(g_strPrnFilePath)
 
         ' The encoded image is written to ImgTmp.$$_ in the print folder and read back line by
@@ -651,8 +650,7 @@ L0:
         Dim dir As String
 
         strDrive = Path.GetPathRoot(strSrcPath)
-        dir = CurDir(strDrive.Substring(0, 1))
-        ChDrive(strDrive.Substring(0, 1))
+        dir = CurDir()
         ChDir(strSrcPath)
 
         nPos = strImgTag.IndexOf("=", StringComparison.CurrentCultureIgnoreCase) + 1
@@ -795,6 +793,7 @@ L0:
         Call InitProtectProg()
 
         g_bWordConv = False
+        On Error Resume Next
         ' Conversion is offered only when the Office ProgID is registered and g_bPrtProg is set.
         If Not (System.Type.GetTypeFromProgID("Word.Application") Is Nothing) Then
             g_bWordConv = g_bPrtProg
@@ -808,6 +807,7 @@ L0:
         Else
             g_bExcelConv = False
         End If
+        On Error GoTo 0
 
         If File.Exists(My.Application.Info.DirectoryPath & "\Printer.chm") Then
             g_strHelpFile = My.Application.Info.DirectoryPath & "\Printer.chm"
