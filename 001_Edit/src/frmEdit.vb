@@ -115,6 +115,32 @@ Public Class frmEdit
 		UpDateEditTool()
 	End Sub
 
+	'アウトラインツリーの作成
+	Private Sub CreateOutLineTree()
+		Dim i As Integer
+
+		' 印刷プレビューから渡された見出しツリー(g_pSecBuf)をそのままツリーにする。
+		' ノードの Name は "<見出し行(0始まり)>|<見出し番号累計>"、Text は見出し文字列。
+		With tvOutline
+			.Nodes.Clear()
+			For i = 0 To g_pSecBuf.Count - 1
+				Call CreateOutLineTreeSub(.Nodes, g_pSecBuf(i))
+			Next
+			.ExpandAll()
+		End With
+	End Sub
+
+	'見出しのノードを追加し、下位の見出しを子ノードとして追加する
+	Private Sub CreateOutLineTreeSub(ByVal pNodes As TreeNodeCollection, ByVal pSec As CSection)
+		Dim tn As TreeNode
+		Dim i As Short
+
+		tn = pNodes.Add(Trim(CStr(pSec.SecLine)) & "|" & Trim(CStr(pSec.SecNoCnt)), pSec.SecText)
+		For i = 0 To pSec.ChildCnt - 1
+			Call CreateOutLineTreeSub(tn.Nodes, pSec.Child(i))
+		Next
+	End Sub
+
 	'文字列の挿入(行単位)
 	Private Sub RowArrange(ByVal strStTag As String, ByVal strEnTag As String)
 		Dim cr As CHARRANGE

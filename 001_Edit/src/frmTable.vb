@@ -249,6 +249,145 @@ Public Class frmTable
         m_strCode = strCode.ToString
     End Sub
     ''' <summary>
+    ''' 行 nStartRow～nEndRow（m_pCell の行番号）の罫線コード(TL)とセルコード(TD)を作成する。
+    ''' 罫線は行ごとに、同じ罫線の続くセルを１つに纏める。罫線の無い行は TL=0 で書く
+    ''' （CTable はヘッダー・フッターの行数を TL の行範囲から求めるため）。
+    ''' TL=0 と TL=11 だけの行が続く時は、その行を纏める。
+    ''' セルは結合の先頭セルと、文字・配置が既定（空・中央）でないセルを書く。
+    ''' </summary>
+    Private Sub CreateTableCodeSub(ByRef strCode As System.Text.StringBuilder, ByVal nStartRow As Integer, ByVal nEndRow As Integer)
+        Dim nRow As Integer, nCol As Integer, nCol2 As Integer, i As Integer
+        Dim pCell As CTableCell
+        Dim pLine As List(Of String)
+        Dim pLinePrev As List(Of String) = Nothing
+        Dim nLineRow As Integer
+        Dim bMerge As Boolean
+
+        '------------------------------------------------------------------
+        '   罫線コード作成（"線種|開始列|終了列" を行ごとに集める）
+        '------------------------------------------------------------------
+        For nRow = nStartRow To nEndRow
+            pLine = New List(Of String)
+            nCol = 0
+            Do While (nCol < m_nCols)
+                ' 同じ罫線のセルが続く範囲 nCol～nCol2
+                pCell = m_pCell(nRow, nCol)
+                nCol2 = nCol
+                Do While (nCol2 + 1 < m_nCols)
+                    With m_pCell(nRow, nCol2 + 1)
+                        If (.uLine <> pCell.uLine Or .bLine <> pCell.bLine Or .lLine <> pCell.lLine Or .rLine <> pCell.rLine) Then
+                            Exit Do
+                        End If
+                    End With
+                    nCol2 = nCol2 + 1
+                Loop
+
+                If (pCell.uLine = ENUM_LINESTYLE.LSTYLE_NORMAL And pCell.bLine = ENUM_LINESTYLE.LSTYLE_NORMAL And _
+                    pCell.lLine = ENUM_LINESTYLE.LSTYLE_NORMAL And pCell.rLine = ENUM_LINESTYLE.LSTYLE_NORMAL) Then
+                    pLine.Add(String.Format("11|{0}|{1}", nCol, nCol2))                 ' 全枠細線
+                ElseIf (pCell.uLine = ENUM_LINESTYLE.LSTYLE_BOLD And pCell.bLine = ENUM_LINESTYLE.LSTYLE_BOLD And _
+                    pCell.lLine = ENUM_LINESTYLE.LSTYLE_BOLD And pCell.rLine = ENUM_LINESTYLE.LSTYLE_BOLD) Then
+                    For i = nCol To nCol2
+                        pLine.Add(String.Format("10|{0}|{1}", i, i))                    ' 周囲太線（セルごと）
+                    Next
+                Else
+                    ' 上側・下側（上側の太線・二重線は上の行の下側として書かれる）
+                    If (pCell.uLine = ENUM_LINESTYLE.LSTYLE_NORMAL And pCell.bLine = ENUM_LINESTYLE.LSTYLE_NORMAL) Then
+                        pLine.Add(String.Format("6|{0}|{1}", nCol, nCol2))              ' 上下細線
+                    Else
+                        If (pCell.uLine = ENUM_LINESTYLE.LSTYLE_NORMAL) Then
+                            pLine.Add(String.Format("16|{0}|{1}", nCol, nCol2))         ' 上側細線
+                        End If
+                        If (pCell.bLine = ENUM_LINESTYLE.LSTYLE_NORMAL) Then
+                            pLine.Add(String.Format("1|{0}|{1}", nCol, nCol2))          ' 下側細線
+                        ElseIf (pCell.bLine = ENUM_LINESTYLE.LSTYLE_DOUBLE) Then
+                            pLine.Add(String.Format("4|{0}|{1}", nCol, nCol2))          ' 下側二重線
+                        ElseIf (pCell.bLine = ENUM_LINESTYLE.LSTYLE_BOLD) Then
+                            pLine.Add(String.Format("5|{0}|{1}", nCol, nCol2))          ' 下側太線
+                        End If
+                    End If
+                    ' 左側・右側はセルごと。右側は右のセルの左側と同じ線なので、右端か右のセルに左側が無い時だけ書く
+                    For i = nCol To nCol2
+                        If (m_pCell(nRow, i).lLine <> ENUM_LINESTYLE.LSTYLE_NONE) Then
+                            pLine.Add(String.Format("2|{0}|{1}", i, i))                 ' 左側細線
+                        End If
+                        If (m_pCell(nRow, i).rLine <> ENUM_LINESTYLE.LSTYLE_NONE) Then
+                            If (i = m_nCols - 1) Then
+                                pLine.Add(String.Format("3|{0}|{1}", i, i))             ' 右側細線
+                            ElseIf (m_pCell(nRow, i + 1).lLine = ENUM_LINESTYLE.LSTYLE_NONE) Then
+                                pLine.Add(String.Format("3|{0}|{1}", i, i))
+                            End If
+                        End If
+                    Next
+                End If
+                nCol = nCol2 + 1
+            Loop
+            If (pLine.Count = 0) Then
+                pLine.Add(String.Format("0|{0}|{1}", 0, m_nCols - 1))                  ' 罫線無し
+            End If
+
+            ' 前の行と同じで TL=0 か TL=11 だけならば纏める
+            bMerge = False
+            If (Not pLinePrev Is Nothing) Then
+                bMerge = (String.Join(",", pLine) = String.Join(",", pLinePrev))
+                For i = 0 To pLine.Count - 1
+                    If (Not pLine(i).StartsWith("0|") And Not pLine(i).StartsWith("11|")) Then
+                        bMerge = False
+                    End If
+                Next
+            End If
+            If (Not bMerge) Then
+                If (Not pLinePrev Is Nothing) Then
+                    Call CreateTableLineCode(strCode, pLinePrev, nLineRow, nRow - 1)
+                End If
+                pLinePrev = pLine
+                nLineRow = nRow
+            End If
+        Next
+        If (Not pLinePrev Is Nothing) Then
+            Call CreateTableLineCode(strCode, pLinePrev, nLineRow, nEndRow)
+        End If
+
+        '------------------------------------------------------------------
+        '   セルコード作成
+        '------------------------------------------------------------------
+        For nRow = nStartRow To nEndRow
+            For nCol = 0 To (m_nCols - 1)
+                pCell = m_pCell(nRow, nCol)
+                ' 結合で隠れたセルと、既定のままのセルは書かない
+                If (pCell.MeargeCols < 0) Then
+                    Continue For
+                End If
+                If (pCell.MeargeCols = 0 And pCell.Value = "" And pCell.Align = ENUM_CELLALIGN.CELLALIGN_CENTER_MIDDLE) Then
+                    Continue For
+                End If
+                With strCode
+                    .Append(String.Format("    <TD={0}, ROW={1}, SCOL={2}, ECOL={3}, ALIGN={4}", pCell.Value, nRow, nCol, nCol + pCell.MeargeCols, pCell.HAlignText))
+                    .Append(">")
+                    .Append(vbCrLf)
+                End With
+            Next
+        Next
+
+    End Sub
+    ''' <summary>
+    ''' CreateTableCodeSub で集めた "線種|開始列|終了列" を、行 nStartRow～nEndRow の TL として書く。
+    ''' </summary>
+    Private Sub CreateTableLineCode(ByRef strCode As System.Text.StringBuilder, ByVal pLine As List(Of String), ByVal nStartRow As Integer, ByVal nEndRow As Integer)
+        Dim i As Integer
+        Dim szStr() As String
+
+        For i = 0 To pLine.Count - 1
+            szStr = pLine(i).Split("|"c)
+            With strCode
+                .Append(String.Format("    <TL={0}, SROW={1}, SCOL={2}, EROW={3}, ECOL={4}", szStr(0), nStartRow, szStr(1), nEndRow, szStr(2)))
+                .Append(">")
+                .Append(vbCrLf)
+            End With
+        Next
+
+    End Sub
+    ''' <summary>
     ''' Removes the column under the cursor from all three sections at once, since they share one
     ''' set of columns. Outer sections have a single fixed column and are left alone.
     ''' </summary>

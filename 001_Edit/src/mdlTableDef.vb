@@ -2,7 +2,7 @@
 ''' Table layout state shared across the program through public module fields, so only one table
 ''' definition is held at a time.
 ''' </summary>
-Module mdlTableDef
+Public Module mdlTableDef
 
     '**********************
     '*罫線スタイル
