@@ -795,14 +795,14 @@ L0:
         g_bWordConv = False
         On Error Resume Next
         ' Conversion is offered only when the Office ProgID is registered and g_bPrtProg is set.
-        If Not (System.Type.GetTypeFromProgID("Word.Application") Is Nothing) Then
+        If Not (GetTypeFromProgID("Word.Application") Is Nothing) Then
             g_bWordConv = g_bPrtProg
         Else
             g_bWordConv = False
         End If
 
         g_bExcelConv = False
-        If Not (System.Type.GetTypeFromProgID("Excel.Application") Is Nothing) Then
+        If Not (GetTypeFromProgID("Excel.Application") Is Nothing) Then
             g_bExcelConv = g_bPrtProg
         Else
             g_bExcelConv = False
@@ -1502,7 +1502,7 @@ L0:
         Else
             Return ret
         End If
-        app_type = Type.GetTypeFromProgID(wk)
+        app_type = GetTypeFromProgID(wk)
         app = Activator.CreateInstance(app_type)
         If IsNothing(app) = True Then Return ret
 
