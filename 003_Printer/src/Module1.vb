@@ -332,7 +332,8 @@ Partial Module Module1
         ' folder. The drive's previous directory is saved first so the last line can return to
         ' it.
         strDriveCur = Path.GetPathRoot(g_strPrnFilePath)
-        strPathCur = CurDir()
+        strPathCur = CurDir(CChar(strDriveCur.Substring(0, 1)))
+        ChDrive(strDriveCur.Substring(0, 1))
         ChDir(g_strPrnFilePath)
 
         MojiPrWL = Len(strBuf)

@@ -564,7 +564,8 @@ L0:
         Dim fnum As Short
 
         strDrive = Path.GetPathRoot(g_strPrnFilePath)
-        strPwd = CurDir()
+        strPwd = CurDir(strDrive.Substring(0, 1))
+        ChDrive(strDrive.Substring(0, 1))
         ChDir(g_strPrnFilePath)
 
         ' The encoded image is written to ImgTmp.$$_ in the print folder and read back line by
@@ -650,7 +651,8 @@ L0:
         Dim dir As String
 
         strDrive = Path.GetPathRoot(strSrcPath)
-        dir = CurDir()
+        dir = CurDir(strDrive.Substring(0, 1))
+        ChDrive(strDrive.Substring(0, 1))
         ChDir(strSrcPath)
 
         nPos = strImgTag.IndexOf("=", StringComparison.CurrentCultureIgnoreCase) + 1
@@ -793,7 +795,6 @@ L0:
         Call InitProtectProg()
 
         g_bWordConv = False
-        On Error Resume Next
         ' Conversion is offered only when the Office ProgID is registered and g_bPrtProg is set.
         If Not (GetTypeFromProgID("Word.Application") Is Nothing) Then
             g_bWordConv = g_bPrtProg
@@ -807,7 +808,6 @@ L0:
         Else
             g_bExcelConv = False
         End If
-        On Error GoTo 0
 
         If File.Exists(My.Application.Info.DirectoryPath & "\Printer.chm") Then
             g_strHelpFile = My.Application.Info.DirectoryPath & "\Printer.chm"
