@@ -8,6 +8,7 @@
 '   e.Graphics.GetHdc を Integer にして ImportLib の GDI 関数に渡すので (64 ビット Mono では下位
 '   32 ビットだけが残る)、セルごとに Graphics を作り、その間だけ AppDomain のデータ "HDC"
 '   (Hashtable: Integer の hDC → Graphics) に登録する。ImportLib.Gdi がそれを引いて線を描く。
+'   結合の範囲は一つのセルとして、先頭の行・列と範囲の矩形で一度だけ起こす。
 ' - 選択: マウス (ドラッグ・Shift)、矢印キー。編集: 文字キーかダブルクリックで TextBox、Enter で確定、Esc で取消。
 Imports System.ComponentModel
 
@@ -470,11 +471,15 @@ Namespace C1.Win.C1FlexGrid
                     g.DrawRectangle(If(Focused Or m_bEditing, Pens.RoyalBlue, Pens.Gray), rc.X + 1, rc.Y + 1, rc.Width - 2, rc.Height - 2)
                 End If
             End Using
+            ' 結合の範囲は一つのセルとして (先頭の行・列と範囲の矩形で) 一度だけ
             For r = 0 To m_Rows.Count - 1
-                For c = 0 To m_Cols.Count - 1
-                    rc = RangeRect(New CellRange(Me, r, c, r, c))
-                    If rc.IntersectsWith(e.ClipRectangle) Then RaiseOwnerDrawCell(bmp, r, c, rc)
-                Next
+                c = 0
+                Do While c < m_Cols.Count
+                    rng = DrawnRange(r, c)
+                    rc = RangeRect(rng)
+                    If rc.IntersectsWith(e.ClipRectangle) Then RaiseOwnerDrawCell(bmp, r, rng.LeftCol, rc)
+                    c = rng.RightCol + 1
+                Loop
             Next
             e.Graphics.DrawImageUnscaled(bmp, 0, 0)
             bmp.Dispose()
