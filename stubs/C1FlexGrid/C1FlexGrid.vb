@@ -431,40 +431,43 @@ Namespace C1.Win.C1FlexGrid
             Invalidate()
         End Sub
 
+        ''' <summary>描くセルの並び (結合の範囲は一つ)、行ごとに左から。</summary>
+        Private Function DrawnRanges() As List(Of CellRange)
+            Dim lst As New List(Of CellRange), r As Integer, c As Integer
+            For r = 0 To m_Rows.Count - 1
+                c = 0
+                Do While c < m_Cols.Count
+                    lst.Add(DrawnRange(r, c))
+                    c = lst(lst.Count - 1).RightCol + 1
+                Loop
+            Next
+            Return lst
+        End Function
+
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             If Not m_bRedraw Then Exit Sub
-            Dim r As Integer, c As Integer, rng As CellRange, rc As Rectangle
-            Dim bSel As Boolean, cd As CellData
+            Dim rc As Rectangle, bSel As Boolean, cd As CellData
             Dim sel As CellRange = Selection
+            Dim ranges As List(Of CellRange) = DrawnRanges()
             Dim bmp As New Bitmap(Math.Max(1, ClientSize.Width), Math.Max(1, ClientSize.Height))
             Using g As Graphics = Graphics.FromImage(bmp)
                 g.Clear(BackColor)
-                For r = 0 To m_Rows.Count - 1
-                    c = 0
-                    Do While c < m_Cols.Count
-                        rng = DrawnRange(r, c)
-                        rc = RangeRect(rng)
-                        cd = Cell(r, rng.LeftCol, False)
-                        bSel = sel.IsValid AndAlso r >= sel.TopRow And r <= sel.BottomRow And rng.RightCol >= sel.LeftCol And rng.LeftCol <= sel.RightCol
-                        If r < m_Rows.Fixed Or c < m_Cols.Fixed Then
-                            g.FillRectangle(SystemBrushes.Control, rc)
-                        ElseIf bSel And Not (sel.TopRow = sel.BottomRow And sel.LeftCol = sel.RightCol) Then
-                            g.FillRectangle(Brushes.LightSteelBlue, rc)
-                        End If
-                        If cd IsNot Nothing Then DrawContent(g, cd, rc)
-                        c = rng.RightCol + 1
-                    Loop
+                For Each rng As CellRange In ranges
+                    rc = RangeRect(rng)
+                    cd = Cell(rng.r1, rng.LeftCol, False)
+                    bSel = sel.IsValid AndAlso rng.r1 >= sel.TopRow And rng.r1 <= sel.BottomRow And rng.RightCol >= sel.LeftCol And rng.LeftCol <= sel.RightCol
+                    If rng.r1 < m_Rows.Fixed Or rng.LeftCol < m_Cols.Fixed Then
+                        g.FillRectangle(SystemBrushes.Control, rc)
+                    ElseIf bSel And Not (sel.TopRow = sel.BottomRow And sel.LeftCol = sel.RightCol) Then
+                        g.FillRectangle(Brushes.LightSteelBlue, rc)
+                    End If
+                    If cd IsNot Nothing Then DrawContent(g, cd, rc)
                 Next
                 ' 格子は埋めた後に描く (各セルの Right・Bottom に。罫線はこの上に重なる)
-                For r = 0 To m_Rows.Count - 1
-                    c = 0
-                    Do While c < m_Cols.Count
-                        rng = DrawnRange(r, c)
-                        rc = RangeRect(rng)
-                        g.DrawLine(Pens.LightGray, rc.Right, rc.Top, rc.Right, rc.Bottom)
-                        g.DrawLine(Pens.LightGray, rc.Left, rc.Bottom, rc.Right, rc.Bottom)
-                        c = rng.RightCol + 1
-                    Loop
+                For Each rng As CellRange In ranges
+                    rc = RangeRect(rng)
+                    g.DrawLine(Pens.LightGray, rc.Right, rc.Top, rc.Right, rc.Bottom)
+                    g.DrawLine(Pens.LightGray, rc.Left, rc.Bottom, rc.Right, rc.Bottom)
                 Next
                 If sel.IsValid Then
                     rc = RangeRect(DrawnRange(m_nRow, m_nCol))
@@ -472,14 +475,9 @@ Namespace C1.Win.C1FlexGrid
                 End If
             End Using
             ' 結合の範囲は一つのセルとして (先頭の行・列と範囲の矩形で) 一度だけ
-            For r = 0 To m_Rows.Count - 1
-                c = 0
-                Do While c < m_Cols.Count
-                    rng = DrawnRange(r, c)
-                    rc = RangeRect(rng)
-                    If rc.IntersectsWith(e.ClipRectangle) Then RaiseOwnerDrawCell(bmp, r, rng.LeftCol, rc)
-                    c = rng.RightCol + 1
-                Loop
+            For Each rng As CellRange In ranges
+                rc = RangeRect(rng)
+                If rc.IntersectsWith(e.ClipRectangle) Then RaiseOwnerDrawCell(bmp, rng.r1, rng.LeftCol, rc)
             Next
             e.Graphics.DrawImageUnscaled(bmp, 0, 0)
             bmp.Dispose()
