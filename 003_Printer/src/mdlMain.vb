@@ -592,13 +592,13 @@ L0:
     End Sub
     ''' <summary>
     ''' True only when strTarget's full path is longer than strBase's and starts with it. A trailing
-    ''' backslash is added to the base so that "C:\tmp\sgprn1" does not match "C:\tmp\sgprn10\x".
+    ''' separator is added to the base so that "C:\tmp\sgprn1" does not match "C:\tmp\sgprn10\x".
     ''' Equal paths and malformed paths give False.
     ''' </summary>
     Private Function IsInsideFolder(strBase As String, strTarget As String) As Boolean
         Try
             Dim strFullBase As String = Path.GetFullPath(strBase)
-            If Not strFullBase.EndsWith("\") Then strFullBase += "\"
+            If Not strFullBase.EndsWith(Path.DirectorySeparatorChar) Then strFullBase += Path.DirectorySeparatorChar
             Dim strFull As String = Path.GetFullPath(strTarget)
             Return strFull.Length > strFullBase.Length AndAlso strFull.StartsWith(strFullBase, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
