@@ -114,7 +114,7 @@ Namespace C1.C1Preview
         Friend PageNo As Integer
         Friend Items As New List(Of PageItem)
 
-        ''' <summary>ページの内容を g に描く。g の単位はポイント、原点は用紙の左上。</summary>
+        ''' <summary>ページの内容を g に描く。g の座標の 1 単位が 1 ポイント (PageUnit は Pixel にして変換で合わせる)、原点は用紙の左上。</summary>
         Friend Sub Draw(ByVal g As Graphics)
             For Each it As PageItem In Items
                 it.Draw(g)
@@ -262,11 +262,12 @@ Namespace C1.C1Preview
             End If
             Dim g As Graphics = e.Graphics
             Dim st As Drawing2D.GraphicsState = g.Save()
-            g.PageUnit = GraphicsUnit.Point
+            g.PageUnit = GraphicsUnit.Pixel
             ' 原点は印刷可能範囲の左上なので、用紙の左上に戻す (HardMargin は 1/100 インチ)
             If Not PrintDocument.OriginAtMargins Then
-                g.TranslateTransform(-e.PageSettings.HardMarginX * 0.72!, -e.PageSettings.HardMarginY * 0.72!)
+                g.TranslateTransform(-e.PageSettings.HardMarginX * g.DpiX / 100.0!, -e.PageSettings.HardMarginY * g.DpiY / 100.0!)
             End If
+            g.ScaleTransform(g.DpiX / 72.0!, g.DpiY / 72.0!)
             m_pages(m_nPrintPage).Draw(g)
             g.Restore(st)
             m_nPrintPage += 1

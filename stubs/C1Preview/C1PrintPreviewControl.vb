@@ -214,10 +214,9 @@ Namespace C1.Win.C1Preview
             g.FillRectangle(Brushes.White, x0, y0, w, h)
             Dim st As Drawing2D.GraphicsState = g.Save()
             g.SetClip(New Rectangle(x0, y0, w, h))
-            g.PageUnit = GraphicsUnit.Point
-            Dim k As Single = CSng(72.0# / g.DpiX)
-            g.TranslateTransform(x0 * k, y0 * k)
-            g.ScaleTransform(CSng(z * k), CSng(z * k))
+            g.PageUnit = GraphicsUnit.Pixel
+            g.TranslateTransform(x0, y0)
+            g.ScaleTransform(CSng(z), CSng(z))
             g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
             pg.Draw(g)
             g.Restore(st)
