@@ -84,7 +84,7 @@ Partial Class frmAbout
         Me.Name = "frmAbout"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "バージョン情報"
         Me.ResumeLayout(False)
 

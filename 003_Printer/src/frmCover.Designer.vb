@@ -346,7 +346,7 @@ Partial Class frmCover
         Me.Name = "frmCover"
         Me.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "表紙"
         Me.ResumeLayout(False)
         Me.PerformLayout()
