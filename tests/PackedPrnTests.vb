@@ -1,0 +1,40 @@
+Imports System.IO
+Imports Printer
+Imports PrinterLib
+Imports PrinterLib.mdlDefinesT
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>パック済み .prn の保存と読み込み (DocumentSave / DocumentOpen)。</summary>
+Public Class PackedPrnTests
+
+    <Fact>
+    Public Sub DocumentSaveThenOpen_GivesTheTextAndBothPicturesBack()
+        Dim dir As String = NewFolder()
+        Dim png1 As Byte() = WritePicture(dir, "p1.png", Color.Red)
+        Dim png2 As Byte() = WritePicture(dir, "p2.png", Color.Blue)
+        mtTxtCtrl.buf = New List(Of String)
+        g_nRunMode = ENUM_RUNMODE.runmodePreview
+        g_strPrnFile = WritePrintFile(dir, "a.spf", "本文の1行目<BR>", "<IMG SRC=""p1.png"" SIZE=50% ALIGN=CENTER>", "<IMG SRC=""p2.png"" SIZE=50% ALIGN=LEFT>")
+        ReadPrnFile()
+        Dim prn As String = WinPath(Path.Combine(dir, "a.prn"))
+        Assert.Equal(0, DocumentSave(prn))
+
+        Assert.Equal(0, DocumentOpen(prn, False))
+
+        Assert.Equal("本文の1行目<BR>", mtTxtCtrl.buf(0))
+        Assert.Equal(png1, File.ReadAllBytes(Path.Combine(g_strPrnFilePath, "p1.png")))
+        Assert.Equal(png2, File.ReadAllBytes(Path.Combine(g_strPrnFilePath, "p2.png")))
+        AppExit()
+    End Sub
+
+    <Fact>
+    Public Sub DocumentOpen_OfAFileWithoutThePackedHeader_GivesMinusOne()
+        Dim dir As String = NewFolder()
+        Dim spf As String = WritePrintFile(dir, "b.prn", "本文<BR>")
+        Assert.Equal(-1, DocumentOpen(spf, False))
+        Assert.Equal(1, DocumentOpen(WinPath(Path.Combine(dir, "none.prn")), False))
+    End Sub
+
+End Class
