@@ -35,7 +35,7 @@ Friend Class frmColWid
     Private Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOk.Click
         m_nColWid = CInt(txtWid.Text)
         m_nEndState = 1
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub txtWid_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtWid.KeyPress

@@ -116,6 +116,7 @@ Partial Class frmEdit
 		Me.rtbEdit.Size = New System.Drawing.Size(265, 343)
 		Me.rtbEdit.TabIndex = 8
 		Me.rtbEdit.Text = ""
+		Me.rtbEdit.WordWrap = False
 		'
 		'pnlTree
 		'

@@ -49,7 +49,7 @@ Public Class frmEdit
 					MessageBoxButtons.YesNoCancel, _
 					MessageBoxIcon.Question)
 				If res = Windows.Forms.DialogResult.Yes Then
-					.SaveFile(g_strPrnFile, RichTextBoxStreamType.PlainText)
+					System.IO.File.WriteAllText(g_strPrnFile, String.Join(vbCrLf, .Lines), System.Text.Encoding.GetEncoding("shift_jis"))
 					nRes = 1
 				ElseIf res = Windows.Forms.DialogResult.No Then
 					nRes = -1
@@ -505,7 +505,7 @@ Public Class frmEdit
 
 		'リッチテキストボックスにファイルをロード
 		With rtbEdit
-			.LoadFile(g_strPrnFile, RichTextBoxStreamType.PlainText)
+			.Text = System.IO.File.ReadAllText(g_strPrnFile, System.Text.Encoding.GetEncoding("shift_jis"))
 			' Sets the wrap point to ten times the box width; wrapped lines still count as
 			' separate lines in GetLineFromCharIndex and GetFirstCharIndexFromLine, which the
 			' outline numbers rely on.
@@ -566,7 +566,7 @@ Public Class frmEdit
 					' EndState 1 tells the caller the report file was written.
 					m_nEndState = 1
 					With rtbEdit
-						.SaveFile(g_strPrnFile, RichTextBoxStreamType.PlainText)
+						System.IO.File.WriteAllText(g_strPrnFile, String.Join(vbCrLf, .Lines), System.Text.Encoding.GetEncoding("shift_jis"))
 					End With
 				Else
 					m_nEndState = 0

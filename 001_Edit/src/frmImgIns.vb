@@ -130,7 +130,7 @@ Friend Class frmImgIns
         m_strImgFile = Path.GetFileName(strName)
         ' EndState stays 0 unless the copy here has finished.
         m_nEndState = vbOK
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub cmdRef_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRef.Click
@@ -171,8 +171,8 @@ Friend Class frmImgIns
 		' Closing by the user only hides the form, so the caller can still read EndState and the
 		' other properties.
 		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing Then
-			Cancel = True
-			Me.Hide()
+			' A dialog shown by ShowDialog is only hidden when it closes; hiding it here instead
+			' leaves the editor disabled under Mono.
         End If
         eventArgs.Cancel = Cancel
     End Sub

@@ -38,7 +38,7 @@ Friend Class frmOutlineIns
         m_strText = txtText.Text
         m_nLevel = udLevel.Value
         m_nEndState = 1
-        Me.Hide()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub frmOutlineIns_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

@@ -155,7 +155,7 @@ Friend Class frmTableInit
 
 		m_strDef = CreateTableStr()
 
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 	End Sub
 
