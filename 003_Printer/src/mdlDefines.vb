@@ -42,7 +42,7 @@ Module mdlDefines
     Public g_strSecForm(1) As String
 
     Public g_nRunMode As ENUM_RUNMODE
-    Public g_strPrnFile As String
+    Public g_strPrnFile As String = ""
     Public g_strPrnFilePath As String
     Public g_nPrnFileType As ENUM_FILETYPE
     Public g_bPrtProg As Boolean
