@@ -393,6 +393,8 @@ Partial Module Module1
             End If
         End If   'ローカルパスが設定されていないなら、プリントファイルのパスを設定
         strImagePath = strImageFileName & strImagePathBitMap
+        ' タグは大文字にされているので、大文字小文字を区別するファイルシステムでは実際の名前を探す
+        If Not File.Exists(strImagePath) AndAlso Directory.Exists(strImageFileName) Then strImagePath = If(Directory.GetFiles(strImageFileName).FirstOrDefault(Function(f) String.Equals(Path.GetFileName(f), strImagePathBitMap, StringComparison.OrdinalIgnoreCase)), strImagePath)
 
         ' A missing file or empty name ends the routine without recording an error.
         If strImagePathBitMap = "" Or File.Exists(strImagePath) = False Then
@@ -531,9 +533,9 @@ Partial Module Module1
             End If
 
             Dim bmp3 As Bitmap = New Bitmap(co_w, co_h,
-                    System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+                    System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             Dim g3 As Graphics = Graphics.FromImage(bmp3)
-            ' Format16bppRgb555 has no alpha channel. Clearing to white first means areas the
+            ' Format24bppRgb (libgdiplus draws on no 16-bit format) has no alpha channel. Clearing to white first means areas the
             ' image does not cover end up white.
             g3.Clear(Color.White)
             g3.DrawImage(img, 0, 0, co_w, co_h)
@@ -550,7 +552,7 @@ Partial Module Module1
             co_h = img.Height
 
             Dim bmp3 As Bitmap = New Bitmap(co_w, co_h,
-                    System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+                    System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             Dim g3 As Graphics = Graphics.FromImage(bmp3)
             g3.Clear(Color.White)
             g3.DrawImage(img, 0, 0, img.Width, img.Height)

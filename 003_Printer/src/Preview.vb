@@ -305,6 +305,7 @@ Friend Class Preview
 
         Dim endtime As DateTime = DateTime.Now
         wnd.Visible = True
+        wnd.c1PrintPreviewControl1.Visible = True
         wnd.c1PrintPreviewControl1.PreviewPane.UpdatePreview() 'Flicker の原因
         wnd.CmdToPrinter.Enabled = True
         wnd.cmdEdit.Enabled = True
