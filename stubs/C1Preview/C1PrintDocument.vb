@@ -262,12 +262,22 @@ Namespace C1.C1Preview
             End If
             Dim g As Graphics = e.Graphics
             Dim st As Drawing2D.GraphicsState = g.Save()
-            g.PageUnit = GraphicsUnit.Pixel
             ' 原点は印刷可能範囲の左上なので、用紙の左上に戻す (HardMargin は 1/100 インチ)
+            Dim hx As Single = 0, hy As Single = 0
             If Not PrintDocument.OriginAtMargins Then
-                g.TranslateTransform(-e.PageSettings.HardMarginX * g.DpiX / 100.0!, -e.PageSettings.HardMarginY * g.DpiY / 100.0!)
+                hx = e.PageSettings.HardMarginX / 100.0!
+                hy = e.PageSettings.HardMarginY / 100.0!
             End If
-            g.ScaleTransform(g.DpiX / 72.0!, g.DpiY / 72.0!)
+            If TypeOf PrintDocument.PrintController Is PreviewPrintController Then
+                ' 画像に描くとき: 画素単位で拡大する (Mono は画像の Graphics では PageUnit を文字に効かせない)
+                g.PageUnit = GraphicsUnit.Pixel
+                g.TranslateTransform(-hx * g.DpiX, -hy * g.DpiY)
+                g.ScaleTransform(g.DpiX / 72.0!, g.DpiY / 72.0!)
+            Else
+                ' プリンター: ポイント単位 (Mono の PostScript 出力は拡大の変換をかけると文字を描かない)
+                g.PageUnit = GraphicsUnit.Point
+                g.TranslateTransform(-hx * 72.0!, -hy * 72.0!)
+            End If
             m_pages(m_nPrintPage).Draw(g)
             g.Restore(st)
             m_nPrintPage += 1

@@ -181,7 +181,7 @@ Namespace C1.Win.C1Preview
             If m_dZoom > 0 Then Return m_dZoom
             Dim pg As Global.C1.C1Preview.Page = CurrentPage()
             If pg Is Nothing Then Return 1
-            Return Math.Max(0.1, (ClientSize.Width - 40) / pg.WidthPt)
+            Return Math.Max(0.1, (ClientSize.Width - 40 - SystemInformation.VerticalScrollBarWidth) / pg.WidthPt)
         End Function
 
         Private Sub UpdateScrollSize()
@@ -281,6 +281,8 @@ Namespace C1.Win.C1Preview
 
             Dim tpThumb As New TabPage("ページ")
             Dim tpOutline As New TabPage("アウトライン")
+            m_thumb.Dock = DockStyle.Fill
+            m_outline.Dock = DockStyle.Fill
             tpThumb.Controls.Add(m_thumb)
             tpOutline.Controls.Add(m_outline)
             m_nav.TabPages.Add(tpThumb)
@@ -397,8 +399,24 @@ Namespace C1.Win.C1Preview
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 
+        ''' <summary>絵の設定されたボタンは絵だけにする (文字は ToolTipText に出る)。無地の絵なら文字だけにする。</summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            For Each it As ToolStripItem In m_toolStrip.Items
+                If it.Image Is Nothing Then Continue For
+                it.DisplayStyle = If(IsPlain(it.Image), ToolStripItemDisplayStyle.Text, ToolStripItemDisplayStyle.Image)
+            Next
         End Sub
+
+        Private Shared Function IsPlain(ByVal img As Image) As Boolean
+            Dim bmp As New Bitmap(img)
+            Dim c0 As Color = bmp.GetPixel(0, 0)
+            For y As Integer = 0 To bmp.Height - 1
+                For x As Integer = 0 To bmp.Width - 1
+                    If bmp.GetPixel(x, y) <> c0 Then Return False
+                Next
+            Next
+            Return True
+        End Function
     End Class
 
 End Namespace

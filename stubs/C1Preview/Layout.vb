@@ -618,21 +618,20 @@ Namespace C1.C1Preview
                 Dim li As New LineInfo With {.Para = rp, .FirstChar = ln(0)}
                 Dim k2 As Integer = ln(0)
                 While k2 < ln(1)
-                    ' 同じ書式の文字をまとめて 1 つの文字列にする
+                    ' 同じ書式の文字の並び。1 文字ずつ測った位置に描く (描くときの字幅が測った幅と違っても重ならない)
                     Dim k3 As Integer = k2
-                    Dim sb As New Text.StringBuilder
+                    Dim cb As CharBox = chars(k2)
                     Dim runX As Double = cx
+                    Dim ty As Double = maxA - Ascent(cb.Font) + cb.Shift
                     While k3 < ln(1) AndAlso chars(k3).Run = chars(k2).Run
                         If anchorsAt.ContainsKey(k3) Then s.Anchors.AddRange(anchorsAt(k3))
                         Dim c As CharBox = chars(k3)
                         li.Rects.Add(New RectangleD(cx, 0, c.W, s.Height))
-                        If c.Ch <> vbCr AndAlso c.Ch <> vbLf Then sb.Append(c.Ch)
+                        If c.Ch <> vbCr AndAlso c.Ch <> vbLf Then s.Items.Add(New TextItem(c.Ch, c.Font, cx, ty))
                         cx += c.W
                         k3 += 1
                     End While
-                    Dim cb As CharBox = chars(k2)
-                    If sb.Length > 0 Then
-                        s.Items.Add(New TextItem(sb.ToString(), cb.Font, runX, maxA - Ascent(cb.Font) + cb.Shift))
+                    If cx > runX Then
                         If cb.Underline Then
                             Dim uy As Double = maxA + cb.Shift + cb.Font.SizeInPoints * 0.1
                             s.Items.Add(New LineItem(runX, uy, cx, uy, New LineDef(New Unit(cb.Font.SizeInPoints * 0.06, UnitTypeEnum.Point), Color.Black)))
