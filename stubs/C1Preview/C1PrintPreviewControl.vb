@@ -1,7 +1,7 @@
 ' ComponentOne のプレビュー部品 C1.Win.C1Preview (C1PrintPreviewControl) の代替 (stand-in)。
 ' 本物は手に入らないため、Preview.Designer / Preview が使うメンバーだけを持つ、素朴なプレビュー画面:
 ' ツールバー (ボタンの絵はフォームのリソースから設定される)、左にサムネイル (ページ一覧) とアウトラインのタブ、
-' 右に生成済みのページを 1 枚ずつ描く PreviewPane。印刷ボタンは印刷ダイアログを出して
+' 右に生成済みのページを 1 枚ずつ描く PreviewPane (検索欄は置き場だけ)。印刷ボタンは印刷ダイアログを出して
 ' C1PrintDocument.PrintDocument (System.Drawing.Printing) で生成済みのページを印刷する。
 Imports System.ComponentModel
 Imports C1.C1Preview
@@ -243,7 +243,6 @@ Namespace C1.Win.C1Preview
         Private m_outline As New C1PreviewOutlineView
         Private m_thumb As New C1PreviewThumbnailView
         Private m_search As New Panel
-        Private m_txtFind As New TextBox
         Private m_bNoNavEvents As Boolean
 
         Public Property AvailablePreviewActions As C1PreviewActionFlags
@@ -269,15 +268,7 @@ Namespace C1.Win.C1Preview
                 AddHandler .Zoom.ZoomTool.ButtonClick, Sub() m_pane.ZoomBy(1.25)
                 AddHandler .Zoom.ZoomOut.Click, Sub() m_pane.ZoomBy(0.8)
                 AddHandler .Zoom.ZoomOutTool.Click, Sub() m_pane.ZoomBy(0.8)
-                AddHandler .Text.Find.Click, Sub() m_search.Visible = Not m_search.Visible
             End With
-
-            ' 検索欄: 入力した文字列を含む次のページへ移る
-            Dim btnFind As New Button With {.Text = "次を検索", .Dock = DockStyle.Top}
-            m_txtFind.Dock = DockStyle.Top
-            m_search.Controls.Add(btnFind)
-            m_search.Controls.Add(m_txtFind)
-            AddHandler btnFind.Click, AddressOf FindNext
 
             Dim tpThumb As New TabPage("ページ")
             Dim tpOutline As New TabPage("アウトライン")
@@ -381,19 +372,6 @@ Namespace C1.Win.C1Preview
             If m_bNoNavEvents Then Return
             Dim pt As ParagraphText = TryCast(e.Node.Tag, ParagraphText)
             If pt IsNot Nothing AndAlso pt.PageIndex >= 0 Then m_pane.PageIndex = pt.PageIndex
-        End Sub
-
-        Private Sub FindNext(ByVal sender As Object, ByVal e As EventArgs)
-            Dim doc As C1PrintDocument = m_pane.Document
-            If doc Is Nothing OrElse m_txtFind.Text = "" Then Return
-            Dim n As Integer = doc.Pages.Count
-            For k As Integer = 1 To n
-                Dim i As Integer = (m_pane.PageIndex + k) Mod n
-                If doc.Pages(i).GetText().Contains(m_txtFind.Text) Then
-                    m_pane.PageIndex = i
-                    Return
-                End If
-            Next
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -376,8 +376,8 @@ Namespace C1.C1Preview
                         frag.m_bounds = rr
                     Else
                         Dim b As RectangleD = frag.m_bounds
-                        Dim l As Double = Math.Min(b.Left, rr.Left), t As Double = Math.Min(b.Top, rr.Top)
-                        frag.m_bounds = New RectangleD(l, t, Math.Max(b.Right, rr.Right) - l, Math.Max(b.Bottom, rr.Bottom) - t)
+                        Dim l As Double = Math.Min(b.X, rr.X), t As Double = Math.Min(b.Y, rr.Y)
+                        frag.m_bounds = New RectangleD(l, t, Math.Max(b.X + b.Width, rr.X + rr.Width) - l, Math.Max(b.Bottom, rr.Bottom) - t)
                     End If
                     frag.CharRects.Add(rr)
                 Next

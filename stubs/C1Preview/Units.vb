@@ -136,15 +136,6 @@ Namespace C1.C1Preview
             Return u
         End Operator
 
-        Public Overrides Function ToString() As String
-            Select Case m_nKind
-                Case KIND_AUTO : Return "Auto"
-                Case KIND_PCT : Return m_dValue.ToString() & "%"
-                Case KIND_DOC : Return m_dValue.ToString()
-                Case Else : Return m_dValue.ToString() & m_eType.ToString()
-            End Select
-        End Function
-
         Friend ReadOnly Property IsAuto() As Boolean
             Get
                 Return m_nKind = KIND_AUTO
@@ -179,50 +170,23 @@ Namespace C1.C1Preview
 
     ''' <summary>Double の矩形 (文書の ResolvedUnit)。</summary>
     Public Structure RectangleD
-        Private m_x, m_y, m_w, m_h As Double
+        Public ReadOnly Property X As Double
+        Public ReadOnly Property Y As Double
+        Public ReadOnly Property Width As Double
+        Public ReadOnly Property Height As Double
 
         Public Sub New(ByVal x As Double, ByVal y As Double, ByVal width As Double, ByVal height As Double)
-            m_x = x : m_y = y : m_w = width : m_h = height
+            Me.X = x : Me.Y = y : Me.Width = width : Me.Height = height
         End Sub
 
-        Public ReadOnly Property X() As Double
-            Get
-                Return m_x
-            End Get
-        End Property
-        Public ReadOnly Property Y() As Double
-            Get
-                Return m_y
-            End Get
-        End Property
-        Public ReadOnly Property Width() As Double
-            Get
-                Return m_w
-            End Get
-        End Property
-        Public ReadOnly Property Height() As Double
-            Get
-                Return m_h
-            End Get
-        End Property
-        Public ReadOnly Property Left() As Double
-            Get
-                Return m_x
-            End Get
-        End Property
         Public ReadOnly Property Top() As Double
             Get
-                Return m_y
-            End Get
-        End Property
-        Public ReadOnly Property Right() As Double
-            Get
-                Return m_x + m_w
+                Return Y
             End Get
         End Property
         Public ReadOnly Property Bottom() As Double
             Get
-                Return m_y + m_h
+                Return Y + Height
             End Get
         End Property
     End Structure
