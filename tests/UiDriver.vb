@@ -55,8 +55,8 @@ Public Class UiDriver
         st.Push(f)
         While st.Count > 0
             Dim c As Control = st.Pop()
-            If TypeOf c Is Button AndAlso c.Text.Replace("&", "").StartsWith(caption) Then
-                CType(c, Button).PerformClick()
+            If TypeOf c Is ButtonBase AndAlso c.Text.Replace("&", "").StartsWith(caption) Then
+                CType(c, Object).PerformClick()
                 Return True
             End If
             For Each cc As Control In c.Controls
