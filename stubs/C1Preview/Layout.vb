@@ -36,15 +36,16 @@ Namespace C1.C1Preview
             Me.Y = y
         End Sub
 
-        ''' <summary>g の 1 単位が 1 ポイントなので、同じ大きさを「単位 = 1」のフォントで描く。</summary>
-        Private Shared s_worldFonts As New Dictionary(Of Font, Font)
+        ''' <summary>g の 1 単位が 1 ポイントなので、同じ大きさを「単位 = 1」のフォントで描く (書体・大きさ・スタイルごとに 1 つ)。</summary>
+        Private Shared s_worldFonts As New Dictionary(Of String, Font)
 
         Public Overrides Sub Draw(ByVal g As Graphics)
             If String.IsNullOrEmpty(Text) Then Return
             Dim wf As Font = Nothing
-            If Not s_worldFonts.TryGetValue(Font, wf) Then
+            Dim key As String = DocLayout.FontKey(Font)
+            If Not s_worldFonts.TryGetValue(key, wf) Then
                 wf = New Font(Font.FontFamily, Font.SizeInPoints, Font.Style, GraphicsUnit.Pixel)
-                s_worldFonts(Font) = wf
+                s_worldFonts(key) = wf
             End If
             Using sf As StringFormat = DocLayout.NewFormat()
                 g.DrawString(Text, wf, Brushes.Black, CSng(X), CSng(Y), sf)
@@ -154,7 +155,7 @@ Namespace C1.C1Preview
 
         Private Shared s_g As Graphics
         Private Shared s_widths As New Dictionary(Of String, Double)
-        Private Shared s_smallFonts As New Dictionary(Of Font, Font)
+        Private Shared s_smallFonts As New Dictionary(Of String, Font)
 
         Private m_doc As C1PrintDocument
         Private m_docUnit As UnitTypeEnum
@@ -188,7 +189,7 @@ Namespace C1.C1Preview
 
         ''' <summary>1 文字の幅 (ポイント)。</summary>
         Private Shared Function CharWidth(ByVal ch As Char, ByVal f As Font) As Double
-            Dim key As String = f.Name & "|" & f.SizeInPoints.ToString() & "|" & CInt(f.Style).ToString() & "|" & ch
+            Dim key As String = FontKey(f) & "|" & ch
             Dim w As Double
             If Not s_widths.TryGetValue(key, w) Then
                 ' 画素で、100 ポイントの同じ書体で測って縮める (Mono は PageUnit によらず画素の整数で返すため)
@@ -210,11 +211,17 @@ Namespace C1.C1Preview
             Return f.SizeInPoints * ff.GetCellAscent(f.Style) / ff.GetEmHeight(f.Style)
         End Function
 
+        Friend Shared Function FontKey(ByVal f As Font) As String
+            Return f.Name & "|" & f.SizeInPoints.ToString() & "|" & CInt(f.Style).ToString()
+        End Function
+
+        ''' <summary>上付き・下付きの小さいフォント。</summary>
         Private Shared Function SmallFont(ByVal f As Font) As Font
             Dim sf As Font = Nothing
-            If Not s_smallFonts.TryGetValue(f, sf) Then
+            Dim key As String = FontKey(f)
+            If Not s_smallFonts.TryGetValue(key, sf) Then
                 sf = New Font(f.FontFamily, f.SizeInPoints * 0.6!, f.Style, GraphicsUnit.Point)
-                s_smallFonts(f) = sf
+                s_smallFonts(key) = sf
             End If
             Return sf
         End Function
