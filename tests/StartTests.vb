@@ -63,4 +63,21 @@ Public Class StartTests
         Assert.StartsWith("FORM Preview ", forms(1))
     End Sub
 
+    <Fact>
+    Public Sub PrintMode_ShowsTheFormatDialogThenThePrintDialogAndPrints()
+        Dim pdfDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+        Dim before As Integer = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).Length, 0)
+        Dim spf As String = WritePrintFile(NewFolder(), "a.spf", "印刷する本文<BR>")
+        Dim forms = Run("O K|OK", "0", spf).Where(Function(l) Not l.StartsWith("FORM frmWait") AndAlso Not l.StartsWith("FORM Progress")).ToList()
+        Assert.Equal(2, forms.Count)
+        Assert.StartsWith("FORM Form3 書式", forms(0))
+        Assert.Contains("Print range", forms(1))
+        ' 仮想プリンタ PDF (cups-pdf) が ~/PDF に書く
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        While sw.ElapsedMilliseconds < 30000 AndAlso If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).Length, 0) = before
+            Threading.Thread.Sleep(500)
+        End While
+        Assert.Equal(before + 1, Directory.GetFiles(pdfDir).Length)
+    End Sub
+
 End Class

@@ -1,0 +1,60 @@
+Imports System.Drawing.Printing
+Imports System.IO
+Imports C1.C1Preview
+Imports Printer
+Imports Xunit
+
+''' <summary>プレビュー: 印刷ファイルのレイアウト (Module1 と C1Preview の代替) と、そこからの印刷。</summary>
+Public Class PreviewTests
+
+    <Fact>
+    Public Sub Example_IsLaidOutWithTocHeadingsFractionTablePictureAndPageNumbers()
+        Dim pv As Preview = OpenPreview(ExampleFile())
+        Dim doc As C1PrintDocument = pv.c1PrintDocument1
+        Dim pages As List(Of String) = PageTexts(pv)
+        pv.Close()
+
+        Assert.Equal(3, pages.Count)
+        ' 目次のページ: 見出しに節番号が付き、ページ番号が続く
+        Assert.StartsWith("目　次第1章 概要・", pages(0))
+        Assert.Matches("1\.1 表と図・+2$", pages(0))
+        ' 本文: 分数 a+b / 2 は分子、分母の順、ページ番号は下に
+        Assert.Contains("これは本文の1行目です。", pages(1))
+        Assert.Contains("x=a+b2", pages(1))
+        Assert.True(doc.Pages(1).Items.OfType(Of LineItem)().Any(), "分数の横線")
+        Assert.EndsWith("1", pages(1))
+        ' 表と図 (<RP> で改ページ)
+        Assert.StartsWith("1.1 表と図品名数量備考りんご10 合計", pages(2))
+        Assert.True(doc.Pages(2).Items.OfType(Of ImageItem)().Any(), "図")
+        Assert.EndsWith("2", pages(2))
+    End Sub
+
+    <Fact>
+    Public Sub LongerInput_GivesMorePages()
+        Dim dir As String = NewFolder()
+        Dim pv As Preview = OpenPreview(WritePrintFile(dir, "short.spf", "短い本文<BR>"))
+        Dim shortPages As Integer = pv.c1PrintDocument1.Pages.Count
+        pv.Close()
+        pv = OpenPreview(WritePrintFile(dir, "long.spf", Enumerable.Range(1, 200).Select(Function(i) "長い本文の" & i & "行目<BR>").ToArray()))
+        Dim pages As List(Of String) = PageTexts(pv)
+        pv.Close()
+
+        Assert.Equal(1, shortPages)
+        Assert.True(pages.Count > 2, pages.Count.ToString())
+        Assert.Contains("長い本文の200行目", pages(pages.Count - 1))
+    End Sub
+
+    <Fact>
+    Public Sub PrintButton_PrintsTheGeneratedPages()
+        Dim pv As Preview = OpenPreview(ExampleFile())
+        Dim ctl As New PreviewPrintController
+        pv.c1PrintDocument1.PrintDocument.PrintController = ctl
+        Using d As New UiDriver(Function(f) UiDriver.Click(f, "OK"))
+            pv.CmdToPrinter.PerformClick()
+        End Using
+        pv.Close()
+
+        Assert.Equal(3, ctl.GetPreviewPageInfo().Length)
+    End Sub
+
+End Class
