@@ -409,6 +409,7 @@ Friend Class Form3
         End If
 
         m_nEndState = -1
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK    'Mono は Hide だけでは呼び出し元を使用可に戻さない
         Me.Hide()
 
     End Sub
