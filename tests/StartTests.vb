@@ -65,7 +65,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub PrintMode_ShowsTheFormatDialogThenThePrintDialogAndPrints()
-        Dim pdfDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "PDF")
+        ' cups-pdf は印刷した人の (passwd の) ホームの PDF フォルダに書く
+        Dim pdfDir As String = Path.Combine(File.ReadAllLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(a) a(0) = Environment.UserName)(5), "PDF")
         Dim before As Integer = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).Length, 0)
         Dim spf As String = WritePrintFile(NewFolder(), "a.spf", "印刷する本文<BR>")
         Dim forms = Run("O K|OK", "0", spf).Where(Function(l) Not l.StartsWith("FORM frmWait") AndAlso Not l.StartsWith("FORM Progress")).ToList()

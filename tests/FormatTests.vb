@@ -1,0 +1,126 @@
+Imports System.IO
+Imports Printer
+Imports Xunit
+
+''' <summary>書式ダイアログ (Form3): 変更の反映、書式保存、左余白の検査、バージョン情報。</summary>
+Public Class FormatTests
+
+    <Fact>
+    Public Sub ChangedOptions_ReLayOutThePreview()
+        Dim pv As Preview = OpenPreview(ExampleFile())
+        Dim before As List(Of String) = PageTexts(pv)
+        Using d As New UiDriver(Function(f)
+                                    If Not TypeOf f Is Form3 Then Return False
+                                    f.BeginInvoke(New Action(Sub()
+                                                                 With CType(f, Form3)
+                                                                     .chkTOC.Checked = False
+                                                                     .chkSection.Checked = False
+                                                                     .CmdOk.PerformClick()
+                                                                 End With
+                                                             End Sub))
+                                    Return True
+                                End Function)
+            pv.cmdFormat.PerformClick()
+        End Using
+        Dim after As List(Of String) = PageTexts(pv)
+        Dim enabled As Boolean = pv.Enabled
+        pv.Close()
+
+        Assert.Equal(3, before.Count)
+        ' 目次のページが無くなり、見出しの節番号も付かない
+        Assert.Equal(2, after.Count)
+        Assert.StartsWith("概要これは本文の1行目です。", after(0))
+        Assert.True(enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SaveStyle_StoresTheSettingsThatTheNextStartReads()
+        CallMain("ReadRegFormat")
+        Dim saved As Short = g_nLeftMargin
+        Try
+            Using d As New UiDriver(Function(f)
+                                        If Not TypeOf f Is Form3 Then Return False
+                                        With CType(f, Form3)
+                                            .TextMargin.Text = "27"
+                                            .CmdSaveStyle.PerformClick()
+                                            .CmdCancel.PerformClick()
+                                        End With
+                                        Return True
+                                    End Function)
+                Using fm As New Form3
+                    fm.LoadMode = 1
+                    fm.ShowDialog()
+                End Using
+            End Using
+            g_nLeftMargin = 0
+            CallMain("ReadRegFormat")
+            Assert.Equal(27, g_nLeftMargin)
+        Finally
+            g_nLeftMargin = saved
+            WriteRegFormat()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LeftMarginOfZeroOrOverThirty_GetsItsMessageAndTheDialogStays()
+        Dim messages As New List(Of String)
+        Dim stays As New List(Of Boolean)
+        Using d As New UiDriver(Function(f)
+                                    If f.GetType().Name = "MessageBoxForm" Then
+                                        messages.Add(UiDriver.TextOf(f))
+                                        Return UiDriver.Click(f, "OK")
+                                    End If
+                                    If Not TypeOf f Is Form3 Then Return False
+                                    ' メッセージはモーダルなので、Tick の外 (BeginInvoke) で押す
+                                    f.BeginInvoke(New Action(Sub()
+                                                                 With CType(f, Form3)
+                                                                     For Each m In {"0", "31"}
+                                                                         .TextMargin.Text = m
+                                                                         .CmdOk.PerformClick()
+                                                                         stays.Add(.Visible)
+                                                                     Next
+                                                                     .CmdCancel.PerformClick()
+                                                                 End With
+                                                             End Sub))
+                                    Return True
+                                End Function)
+            Using fm As New Form3
+                fm.LoadMode = 1
+                fm.ShowDialog()
+                Assert.Equal(0, fm.GetEndState)
+            End Using
+        End Using
+
+        Assert.Equal({True, True}, stays)
+        Assert.Equal(2, messages.Count)
+        Assert.Contains("左余白を設定してください", messages(0))
+        Assert.Contains("左余白は0mm～30mmの間で設定してください", messages(1))
+    End Sub
+
+    <Fact>
+    Public Sub VersionInfo_OpensFromThePreviewAndFromTheFormatDialog()
+        Dim pv As Preview = OpenPreview(ExampleFile())
+        Dim abouts As New List(Of String)
+        Using d As New UiDriver(Function(f)
+                                    If TypeOf f Is frmAbout Then
+                                        abouts.Add(UiDriver.TextOf(f))
+                                        f.Close()
+                                        Return True
+                                    End If
+                                    If Not TypeOf f Is Form3 Then Return False
+                                    f.BeginInvoke(New Action(Sub()
+                                                                 CType(f, Form3).cmdVer.PerformClick()
+                                                                 CType(f, Form3).CmdCancel.PerformClick()
+                                                             End Sub))
+                                    Return True
+                                End Function)
+            pv.cmdVer.PerformClick()
+            pv.cmdFormat.PerformClick()
+        End Using
+        pv.Close()
+
+        Assert.Equal(2, abouts.Count)
+        Assert.All(abouts, Sub(t) Assert.Contains("バージョン " & GetType(Preview).Assembly.GetName().Version.ToString(), t))
+    End Sub
+
+End Class
