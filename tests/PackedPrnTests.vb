@@ -30,10 +30,15 @@ Public Class PackedPrnTests
     End Sub
 
     <Fact>
-    Public Sub DocumentOpen_OfAFileWithoutThePackedHeader_GivesMinusOne()
+    Public Sub DocumentOpen_OfAFileWithoutThePackedHeader_SaysSoFromThePreview()
         Dim dir As String = NewFolder()
         Dim spf As String = WritePrintFile(dir, "b.prn", "本文<BR>")
         Assert.Equal(-1, DocumentOpen(spf, False))
+        ' 開く ボタン (bModePrev = True) からはメッセージが出る
+        Using d As New UiDriver(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso UiDriver.Click(f, "OK"))
+            Assert.Equal(-1, DocumentOpen(spf, True))
+            Assert.Contains("b.prnはSOGOオリジナルファイルではありません。", d.Shown.Single())
+        End Using
         Assert.Equal(1, DocumentOpen(WinPath(Path.Combine(dir, "none.prn")), False))
     End Sub
 
