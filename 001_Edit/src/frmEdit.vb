@@ -170,8 +170,9 @@ Public Class frmEdit
 					strPut = .ToString
 				End With
 				AddString(strPut)
-				crSave.cpMin = cr.cpMax
-				crSave.cpMax = cr.cpMax
+				' The start tag just put before the selection moved its end on by the tag's length.
+				crSave.cpMin = cr.cpMax + Len(strPut)
+				crSave.cpMax = cr.cpMax + Len(strPut)
 				Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, crSave)
 				Call SetCsrlOneUpDownRow(nLeng, 1)
 				With strTmp
@@ -929,7 +930,8 @@ Public Class frmEdit
 		If i <> 0 Then
 			If eFlg Then
 				cr.cpMin = eStr
-				cr.cpMax = eStr2 + 1
+				' Up to the end of "</TABLE>" only: the table code written back has no line break after it.
+				cr.cpMax = eStr2
 				Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, cr)
 				rtbEdit.SelectedText = tstr
 			Else

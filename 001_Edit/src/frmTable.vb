@@ -546,7 +546,8 @@ Public Class frmTable
             Next
 
             If (m_nRows > 0) Then
-                ReDim m_pCell(m_nRows - 1, m_nCols - 1)
+                ' One row fewer: a spare row would make the next ReDim Preserve (InsertColumn) change the first dimension.
+                ReDim m_pCell(m_nRows - 2, m_nCols - 1)
             End If
 
             For nRow2 = 0 To nRow - 1
