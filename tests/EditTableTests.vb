@@ -1,0 +1,104 @@
+Imports C1.Win.C1FlexGrid
+Imports Edit
+Imports Xunit
+
+''' <summary>表の挿入: frmTableInit で作り、frmTable で編集し、表のコードとして書き戻す。</summary>
+Public Class EditTableTests
+
+    ''' <summary>パレットの 表の挿入 を押す。新しい表は 3 列、ヘッダー 1 行、ループ 2 行。edit の後に 編集終了 に はい。</summary>
+    Private Shared Function InsertTable(ByVal fn As frmEdit, ByVal edit As Action(Of frmTable), Optional ByVal answer As String = "Yes") As List(Of String)
+        Using d As New UiDriver(Function(f)
+                                    If TypeOf f Is frmTableInit Then
+                                        CType(f, frmTableInit).udCOls.Value = 3
+                                        CType(f, frmTableInit).udRowL.Value = 2
+                                        Return UiDriver.Click(f, "O K")
+                                    ElseIf TypeOf f Is frmTable Then
+                                        Pump()
+                                        edit(CType(f, frmTable))
+                                        Using m As New UiDriver(Function(g) UiDriver.Click(g, answer))
+                                            UiDriver.Click(f, "編集終了")
+                                        End Using
+                                        Return True
+                                    End If
+                                    Return UiDriver.Click(f, "Yes")      ' 選択された表を変更しますか？
+                                End Function)
+            Tool(fn).cmdTable.PerformClick()
+            Return d.Shown
+        End Using
+    End Function
+
+    ''' <summary>グリッドをクリックしたように入り、セルを選ぶ。</summary>
+    Private Shared Sub Pick(ByVal g As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, Optional ByVal r2 As Integer = -1, Optional ByVal c2 As Integer = -1)
+        g.Focus()
+        Pump()
+        g.Row = r1 : g.Col = c1
+        g.RowSel = If(r2 < 0, r1, r2) : g.ColSel = If(c2 < 0, c1, c2)
+    End Sub
+
+    ''' <summary>選んだセルに打ち込み、Enter で確定する。</summary>
+    Private Shared Sub Type(ByVal g As C1FlexGrid, ByVal text As String)
+        Invoke(g, "OnKeyPress", New KeyPressEventArgs(text(0)))
+        Dim box As TextBox = g.Controls.OfType(Of TextBox)().Last()
+        box.Text = text
+        Invoke(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    <Fact>
+    Public Sub NewTable_EditedInTheTableEditor_IsWrittenBackAsTableCode()
+        Dim fn As frmEdit = OpenEditor(NewFolder(), {"abc", "def"})
+        Dim seen As New List(Of Object)
+        Sel(fn, 5, 0)
+        InsertTable(fn, Sub(t)
+                            Pick(t.vsfHeader, 0, 0) : Type(t.vsfHeader, "品名") : t.tRIGHT.PerformClick()
+                            Pick(t.vsfLoop, 1, 0) : t.ROWDEL.PerformClick()
+                            Pick(t.vsfLoop, 0, 0, 0, 1) : t.MERGE.PerformClick()
+                            Pick(t.vsfLoop, 0, 0, 0, 2) : t.枠なし.PerformClick()
+                            Pick(t.vsfHeader, 0, 2) : t.COLINS.PerformClick()
+                            Using w As New UiDriver(Function(g)
+                                                        If Not TypeOf g Is frmColWid Then Return False
+                                                        CType(g, frmColWid).txtWid.Text = "25"
+                                                        Return UiDriver.Click(g, "O K")
+                                                    End Function)
+                                Pick(t.vsfLoop, 0, 3) : t.列幅.PerformClick()
+                            End Using
+                            seen.AddRange({t.vsfHeader.GetData(0, 0), t.vsfLoop.Rows.Count, t.vsfLoop.Cols.Count})
+                        End Sub)
+        Assert.Equal({"品名", 1, 4}, seen)
+        Dim code As String = TextOf(fn)
+        Assert.StartsWith("abc|<TABLE ROW=2, COL=4>|  <COLWIDTH=10, SCOL=0, ECOL=2>|  <COLWIDTH=25, SCOL=3, ECOL=3>|  <HEADER>|", code)
+        For Each line In {"<TD=品名, ROW=0, SCOL=0, ECOL=0, ALIGN=RIGHT>", "<TL=0, SROW=1, SCOL=0, EROW=1, ECOL=3>", "<TD=, ROW=1, SCOL=0, ECOL=1, ALIGN=CENTER>"}
+            Assert.Contains("|    " & line & "|", code)
+        Next
+        Assert.EndsWith("|  </LOOP>|</TABLE>|def|", code)
+        CloseEditor(fn)
+    End Sub
+
+    ''' <summary>An existing table comes back unchanged when nothing was edited, a merge comes back as ECOL, and No keeps the text.</summary>
+    <Fact>
+    Public Sub ExistingTable_UnchangedWhenNotEdited_MergeWrittenAsECOL_NoKeepsIt()
+        Dim table = {"<TABLE ROW=3, COL=3>", "  <COLWIDTH=10, SCOL=0, ECOL=1>", "  <COLWIDTH=20, SCOL=2, ECOL=2>",
+                     "  <HEADER>", "    <TL=11, SROW=0, SCOL=0, EROW=0, ECOL=2>", "    <TD=品名, ROW=0, SCOL=0, ECOL=0, ALIGN=LEFT>",
+                     "    <TD=数量, ROW=0, SCOL=1, ECOL=1, ALIGN=RIGHT>", "  </HEADER>", "  <LOOP>",
+                     "    <TL=11, SROW=1, SCOL=0, EROW=2, ECOL=2>", "    <TD=合計, ROW=2, SCOL=0, ECOL=1, ALIGN=CENTER>",
+                     "  </LOOP>", "</TABLE>"}
+        Dim src As String = "abc|" & String.Join("|", table) & "|def|"
+        Dim fn As frmEdit = OpenEditor(NewFolder(), {"abc"}.Concat(table).Concat({"def"}).ToArray())
+        Sel(fn, 30, 0)
+        Assert.Contains("選択された表を変更しますか？", InsertTable(fn, Sub(t) Pump())(0))
+        Assert.Equal(src, TextOf(fn))
+
+        Sel(fn, 30, 0)
+        InsertTable(fn, Sub(t)
+                            Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
+                        End Sub, "No")
+        Assert.Equal(src, TextOf(fn))
+
+        Sel(fn, 30, 0)
+        InsertTable(fn, Sub(t)
+                            Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
+                        End Sub)
+        Assert.Equal(src.Replace("|    <TD=合計", "|    <TD=, ROW=1, SCOL=1, ECOL=2, ALIGN=CENTER>|    <TD=合計"), TextOf(fn))
+        CloseEditor(fn)
+    End Sub
+
+End Class
