@@ -5,7 +5,7 @@ Imports Xunit
 ''' <summary>表の挿入: frmTableInit で作り、frmTable で編集し、表のコードとして書き戻す。</summary>
 Public Class EditTableTests
 
-    ''' <summary>パレットの 表の挿入 を押す。新しい表は 3 列、ヘッダー 1 行、ループ 2 行。edit の後に 編集終了 に はい。</summary>
+    ''' <summary>パレットの 表の挿入 を押す。新しい表は 3 列、ヘッダー 1 行、ループ 2 行。edit の後、編集終了 の問いに answer。</summary>
     Private Shared Function InsertTable(ByVal fn As frmEdit, ByVal edit As Action(Of frmTable), Optional ByVal answer As String = "Yes") As List(Of String)
         Using d As New UiDriver(Function(f)
                                     If TypeOf f Is frmTableInit Then
@@ -73,7 +73,7 @@ Public Class EditTableTests
         CloseEditor(fn)
     End Sub
 
-    ''' <summary>An existing table comes back unchanged when nothing was edited, a merge comes back as ECOL, and No keeps the text.</summary>
+    ''' <summary>既存の表: 何も変えなければそのまま戻り、結合は ECOL で書かれ、編集終了で いいえ なら元のまま。</summary>
     <Fact>
     Public Sub ExistingTable_UnchangedWhenNotEdited_MergeWrittenAsECOL_NoKeepsIt()
         Dim table = {"<TABLE ROW=3, COL=3>", "  <COLWIDTH=10, SCOL=0, ECOL=1>", "  <COLWIDTH=20, SCOL=2, ECOL=2>",

@@ -27,7 +27,7 @@ Public Class EditTests
         CloseEditor(fn)
     End Sub
 
-    ''' <summary>The tree's line numbers follow lines inserted above a heading (RowChangeCheck).</summary>
+    ''' <summary>見出しの上に行が入っても、ツリーのノードはその見出しの行へ行く (RowChangeCheck)。</summary>
     <Fact>
     Public Sub InsertedLinesAboveAHeading_KeepItsNodeOnIt()
         Dim fn As frmEdit = OpenEditor(NewFolder(), {"本文", "<OUTLINE SEC=1>概要</OUTLINE>"}, Sec(1, "第1章 概要"))
@@ -79,7 +79,7 @@ Public Class EditTests
         CloseEditor(fn)
     End Sub
 
-    ''' <summary>Selections crossing a line break: 文字飾り puts an empty pair at the start; 整形済み goes around the lines.</summary>
+    ''' <summary>改行をまたぐ選択: 文字飾りは囲まずに選択の始めに空の組を置き、整形済みは行ごと囲む。</summary>
     <Fact>
     Public Sub SelectionAcrossLines_IsNotWrappedByDecorations_ButByBlocks()
         Dim fn As frmEdit = OpenEditor(NewFolder(), {"abc", "def", "ghi", "jkl"})
