@@ -6,7 +6,7 @@ Imports Xunit
 Public Class EditTableTests
 
     ''' <summary>パレットの 表の挿入 を押す。新しい表は 3 列、ヘッダー 1 行、ループ 2 行。edit の後、編集終了 の問いに answer。</summary>
-    Private Shared Function InsertTable(ByVal fn As frmEdit, ByVal edit As Action(Of frmTable), Optional ByVal answer As String = "Yes") As List(Of String)
+    Friend Shared Function InsertTable(ByVal fn As frmEdit, ByVal edit As Action(Of frmTable), Optional ByVal answer As String = "Yes") As List(Of String)
         Using d As New UiDriver(Function(f)
                                     If TypeOf f Is frmTableInit Then
                                         CType(f, frmTableInit).udCOls.Value = 3
@@ -28,7 +28,7 @@ Public Class EditTableTests
     End Function
 
     ''' <summary>グリッドをクリックしたように入り、セルを選ぶ。</summary>
-    Private Shared Sub Pick(ByVal g As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, Optional ByVal r2 As Integer = -1, Optional ByVal c2 As Integer = -1)
+    Friend Shared Sub Pick(ByVal g As C1FlexGrid, ByVal r1 As Integer, ByVal c1 As Integer, Optional ByVal r2 As Integer = -1, Optional ByVal c2 As Integer = -1)
         g.Focus()
         Pump()
         g.Row = r1 : g.Col = c1
@@ -36,7 +36,7 @@ Public Class EditTableTests
     End Sub
 
     ''' <summary>選んだセルに打ち込み、Enter で確定する。</summary>
-    Private Shared Sub Type(ByVal g As C1FlexGrid, ByVal text As String)
+    Friend Shared Sub Type(ByVal g As C1FlexGrid, ByVal text As String)
         Invoke(g, "OnKeyPress", New KeyPressEventArgs(text(0)))
         Dim box As TextBox = g.Controls.OfType(Of TextBox)().Last()
         box.Text = text
