@@ -57,4 +57,15 @@ Public Class PreviewTests
         Assert.Equal(3, ctl.GetPreviewPageInfo().Length)
     End Sub
 
+    <Fact>
+    Public Sub Markup_UnknownTagAndMissingTagEnd_AreRecordedAndLeftOut()
+        Dim pv As Preview = OpenPreview(WritePrintFile(NewFolder(), "e.spf", "前<FOO>後<BR>", "閉じない<BR"))
+        Dim pages As List(Of String) = PageTexts(pv)
+        Dim errs As String() = g_uErr.Take(g_nErrCount).Select(Function(e) e.nLineNo & ":" & e.strMsg).ToArray()
+        pv.Close()
+
+        Assert.StartsWith("前後", pages(0))
+        Assert.Equal({"0:一致する制御文字がありません。", "1:タグの終端記号＞がありません。"}, errs)
+    End Sub
+
 End Class
