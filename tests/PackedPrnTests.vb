@@ -42,4 +42,21 @@ Public Class PackedPrnTests
         Assert.Equal(1, DocumentOpen(WinPath(Path.Combine(dir, "none.prn")), False))
     End Sub
 
+    <Fact>
+    Public Sub DocumentOpen_DecodesNoPictureOutsideItsOwnFolder()
+        Dim dir As String = NewFolder()
+        Dim b64 As String = Convert.ToBase64String(New Byte() {1, 2, 3})
+        Dim prn As String = WritePrintFile(dir, "c.prn", "DORBEBEX_ORIGINAL_FILE", "10000", "1", "<IMG SRC=""中.png"">", "2",
+                                           "..\外.png", "1", b64, "中.png", "1", b64)
+        mtTxtCtrl.buf = New List(Of String)
+        g_nRunMode = ENUM_RUNMODE.runmodePreview
+        g_bFirstTime = False                ' 起動直後と同じく、作業フォルダはまだ無い
+
+        Assert.Equal(0, DocumentOpen(prn, False))
+
+        Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), "外.png")))
+        Assert.Equal({CByte(1), CByte(2), CByte(3)}, File.ReadAllBytes(Path.Combine(g_strPrnFilePath, "中.png")))
+        AppExit()
+    End Sub
+
 End Class
