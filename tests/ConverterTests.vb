@@ -38,4 +38,25 @@ Public Class ConverterTests
         Assert.Equal("0", excel(23).Trim())
     End Sub
 
+    <Fact>
+    Public Sub WordOrExcelOutput_TurnsOffWhatOnlyPrintingUses()
+        CallMain("InitProtectProg")
+        g_nRunMode = ENUM_RUNMODE.RUNMODE_PRTPVIEW
+        Dim states As New List(Of Boolean())
+        Using fm As New Form3
+            fm.LoadMode = 0
+            fm.Show()
+            ' 保護で Word/Excel は選べないので、テストが選んだことにする
+            Assert.False(fm.OptionWord.Enabled)
+            For Each opt As RadioButton In {fm.OptionWord, fm.OptionExcel, fm.OptionPrt}
+                opt.Checked = True
+                states.Add({fm._FrameA_1.Enabled, fm._FrameA_2.Enabled, fm._FrameA_4.Enabled, fm.TextMargin.Enabled, fm._FrameA_3.Enabled, fm.cmbFontSize.Enabled})
+            Next
+        End Using
+
+        Assert.Equal({False, False, False, False, True, True}, states(0))
+        Assert.Equal({False, False, False, False, False, False}, states(1))
+        Assert.Equal({True, True, True, True, True, True}, states(2))
+    End Sub
+
 End Class

@@ -6,30 +6,43 @@ Imports Xunit
 Public Class FormatTests
 
     <Fact>
-    Public Sub ChangedOptions_ReLayOutThePreview()
+    Public Sub ChangedOptions_ReLayOutThePreviewAtTheChosenFontSize()
         Dim pv As Preview = OpenPreview(ExampleFile())
         Dim before As List(Of String) = PageTexts(pv)
+        Dim shownSize As String = ""
         Using d As New UiDriver(Function(f)
                                     If Not TypeOf f Is Form3 Then Return False
                                     f.BeginInvoke(New Action(Sub()
                                                                  With CType(f, Form3)
-                                                                     .chkTOC.Checked = False
-                                                                     .chkSection.Checked = False
-                                                                     .CmdOk.PerformClick()
+                                                                     If shownSize = "" Then
+                                                                         .chkTOC.Checked = False
+                                                                         .chkSection.Checked = False
+                                                                         .cmbFontSize.SelectedItem = "16pt"
+                                                                         shownSize = "-"
+                                                                         .CmdOk.PerformClick()
+                                                                     Else
+                                                                         ' 次に開いた書式にも選んだ大きさが出る
+                                                                         shownSize = .cmbFontSize.Text
+                                                                         .CmdCancel.PerformClick()
+                                                                     End If
                                                                  End With
                                                              End Sub))
                                     Return True
                                 End Function)
             pv.cmdFormat.PerformClick()
+            pv.cmdFormat.PerformClick()
         End Using
         Dim after As List(Of String) = PageTexts(pv)
+        Dim laidOutSize As Single = pv.c1PrintDocument1.Style.Font.Size
         Dim enabled As Boolean = pv.Enabled
         pv.Close()
 
         Assert.Equal(3, before.Count)
         ' 目次のページが無くなり、見出しの節番号も付かない
-        Assert.Equal(2, after.Count)
         Assert.StartsWith("概要これは本文の1行目です。", after(0))
+        Assert.DoesNotContain(after, Function(t) t.Contains("目　次"))
+        Assert.Equal(16.0F, laidOutSize)
+        Assert.Equal("16pt", shownSize)
         Assert.True(enabled)
     End Sub
 

@@ -142,7 +142,6 @@ Partial Class Form3
         'OptionPrt
         '
         Me.OptionPrt.BackColor = System.Drawing.SystemColors.Control
-        Me.OptionPrt.Checked = True
         Me.OptionPrt.Cursor = System.Windows.Forms.Cursors.Default
         Me.OptionPrt.ForeColor = System.Drawing.SystemColors.ControlText
         Me.OptionPrt.Location = New System.Drawing.Point(206, 24)

@@ -446,7 +446,7 @@ Friend Class Form3
 
     End Sub
 
-    Private Sub OptionExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub OptionExcel_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptionExcel.CheckedChanged
         ' Returns on the uncheck event of the option group, so SetState runs once per change.
         If Not eventSender.Checked Then Exit Sub
         Call SetState()
@@ -468,7 +468,7 @@ Friend Class Form3
         Call SetState()
     End Sub
 
-    Private Sub OptionPrt_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub OptionPrt_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptionPrt.CheckedChanged
         If Not eventSender.Checked Then Exit Sub
         Call SetState()
     End Sub
@@ -493,7 +493,7 @@ Friend Class Form3
         Call SetState()
     End Sub
 
-    Private Sub OptionWord_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub OptionWord_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptionWord.CheckedChanged
         If Not eventSender.Checked Then Exit Sub
         Call SetState()
     End Sub

@@ -503,9 +503,12 @@ Friend Class Preview
 
         ' Rebuilds only when settings really changed and there is text loaded to lay out.
         If f And (mtTxtCtrl.buf.Count > 0) Then
+            Dim dFontSize As Double = BaseFontSize
             ReadPrnFile()
             Me.Visible = False
             SetRadicalX()
+            ' SetRadicalX resets the size to the file's; the one chosen in the dialog is kept.
+            BaseFontSize = dFontSize
             SetPageStyleValue()
             DoPreview()
             Me.Visible = True
