@@ -527,17 +527,23 @@ Public Class frmEdit
 		mEditTool = New frmEditTool
 		With mEditTool
 			.m_CallerHandle = MyBase.Handle
-			.Show(Me)
 		End With
 
 		Call UpDateEditTool()
 
 		With Me
 			.WindowState = FormWindowState.Maximized
-			' Only X and Y are applied, so the zero width and height are ignored; the tool window
-			' sits left of the image grid, below the menu.
-			mEditTool.SetBounds(.Width - .vsfGrap.Width - mEditTool.Width, .cbEdit.Top + .cbEdit.Height * 2, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
 		End With
+		' The palette is shown once the modal loop runs: ShowDialog disables every form already
+		' open when Load is over (Mono), and the palette would ignore every click.
+		Me.BeginInvoke(New Action(Sub()
+									  mEditTool.Show(Me)
+									  With Me
+										  ' Only X and Y are applied, so the zero width and height are ignored; the tool window
+										  ' sits left of the image grid, below the menu.
+										  mEditTool.SetBounds(.Width - .vsfGrap.Width - mEditTool.Width, .cbEdit.Top + .cbEdit.Height * 2, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
+									  End With
+								  End Sub))
 
 		' リッチテキストボックの行数を取得
 		With Me
@@ -1144,6 +1150,12 @@ Public Class frmEdit
 		rtbEdit.ScrollToCaret()
 		rtbEdit.Focus()
 
+	End Sub
+
+	' After a palette button has done its work the keyboard goes back to the text; the palette
+	' would keep it.
+	Private Sub mEditTool_Used() Handles mEditTool.OnCut, mEditTool.OnCopy, mEditTool.OnPaste, mEditTool.OnFind, mEditTool.OnUndo, mEditTool.OnRedo, mEditTool.InsSuper, mEditTool.InsSub, mEditTool.InsUnderLine, mEditTool.InsIndent, mEditTool.InsOutline, mEditTool.InsTable, mEditTool.InsImg, mEditTool.InsBR, mEditTool.InsMath, mEditTool.InsRP, mEditTool.InsProtect, mEditTool.InsPre
+		rtbEdit.Focus()
 	End Sub
 
 End Class

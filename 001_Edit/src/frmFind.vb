@@ -81,8 +81,8 @@ Friend Class frmFind
 				Dim nCurPos As Integer
 				nCurPos = m_Rtb.Find(cmbText.Text, findText.chrg.cpMin, nOption)
 				If nCurPos >= 0 Then
-					'検索した位置を先頭として設定する
-					m_Rtb.SelectionStart = nCurPos
+					'検索した文字列を選択する
+					m_Rtb.Select(nCurPos, cmbText.Text.Length)
 					m_Rtb.ScrollToCaret()
 					m_nFlg = 1
 				Else
@@ -103,8 +103,8 @@ Friend Class frmFind
 				Dim nCurPos As Integer
 				nCurPos = m_Rtb.Find(cmbText.Text, findText.chrg.cpMin, nOption)
 				If nCurPos >= 0 Then
-					'検索した位置を先頭として設定する
-					m_Rtb.SelectionStart = nCurPos
+					'検索した文字列を選択する
+					m_Rtb.Select(nCurPos, cmbText.Text.Length)
 					m_Rtb.ScrollToCaret()
 					m_nFlg = 1
 				Else

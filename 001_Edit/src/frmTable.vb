@@ -263,6 +263,19 @@ Public Class frmTable
         Dim nLineRow As Integer
         Dim bMerge As Boolean
 
+        ' グリッドは隣り合うセルの共有する辺を、どちらかのセルに線が有れば引く（挿入した行・列は線無し）。
+        ' 読み戻し（CTable.SetCellLineSub）では後の TL が両方のセルに書くので、線の無い側に相手の線を写しておく。
+        For nRow = nStartRow To nEndRow
+            For nCol = 0 To (m_nCols - 1)
+                With m_pCell(nRow, nCol)
+                    If (.uLine = ENUM_LINESTYLE.LSTYLE_NONE And nRow > 0) Then .uLine = m_pCell(nRow - 1, nCol).bLine
+                    If (.bLine = ENUM_LINESTYLE.LSTYLE_NONE And nRow < m_nRows - 1) Then .bLine = m_pCell(nRow + 1, nCol).uLine
+                    If (.lLine = ENUM_LINESTYLE.LSTYLE_NONE And nCol > 0) Then .lLine = m_pCell(nRow, nCol - 1).rLine
+                    If (.rLine = ENUM_LINESTYLE.LSTYLE_NONE And nCol < m_nCols - 1) Then .rLine = m_pCell(nRow, nCol + 1).lLine
+                End With
+            Next
+        Next
+
         '------------------------------------------------------------------
         '   罫線コード作成（"線種|開始列|終了列" を行ごとに集める）
         '------------------------------------------------------------------

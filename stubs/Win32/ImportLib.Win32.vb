@@ -86,7 +86,8 @@ Partial Public Module ImportLib
                 Case WM_COPY
                     .Copy()
                 Case WM_PASTE
-                    .Paste()
+                    ' The plain text: the RTF that Mono puts on the clipboard garbles Japanese.
+                    .Paste(DataFormats.GetFormat(DataFormats.UnicodeText))
                 Case EM_CANPASTE
                     Return If(.CanPaste(DataFormats.GetFormat(DataFormats.Text)), 1, 0)
                 Case EM_CANUNDO
