@@ -5,22 +5,6 @@ Imports Xunit
 ''' <summary>プレビューの 編集 ボタンから: 見出しツリー、編集の反映 (はい) と破棄 (いいえ)、新しい表のレイアウト。</summary>
 Public Class EditFromPreviewTests
 
-    ''' <summary>編集 を押し、開いた frmEdit で edit をしてから閉じ、変更の問いに answer。</summary>
-    Private Shared Sub EditInPreview(ByVal pv As Preview, ByVal edit As Action(Of frmEdit), ByVal answer As String)
-        Using d As New UiDriver(Function(f)
-                                    If Not TypeOf f Is frmEdit Then Return False
-                                    f.BeginInvoke(New Action(Sub()
-                                                                 edit(CType(f, frmEdit))
-                                                                 Using m As New UiDriver(Function(g) g.GetType().Name = "MessageBoxForm" AndAlso UiDriver.Click(g, answer))
-                                                                     CType(f, frmEdit).cmdClose.PerformClick()
-                                                                 End Using
-                                                             End Sub))
-                                    Return True
-                                End Function)
-            pv.cmdEdit.PerformClick()
-        End Using
-    End Sub
-
     <Fact>
     Public Sub Edit_NoLeavesThePreview_YesReLaysItOutWithTheNewTable()
         Dim pv As Preview = OpenPreview(ExampleFile())

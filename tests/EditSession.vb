@@ -1,25 +1,52 @@
 Imports System.Reflection
 Imports Edit
+Imports Printer
 
 ''' <summary>
-''' テスト用: 印刷ファイルで編集ツール (frmEdit) を、印刷プレビューの cmdEdit_Click と同じ設定で開き、操作する。
+''' テスト用: 印刷ファイルで編集ツール (frmEdit) を、印刷プレビューの 編集 ボタンから開き、操作する。
 ''' </summary>
 Friend Module EditSession
 
-    ''' <summary>lines の印刷ファイル a.spf を dir に書き、それで frmEdit を開く (見出しツリーは secs)。</summary>
-    Friend Function OpenEditor(ByVal dir As String, ByVal lines() As String, ByVal ParamArray secs() As CSection) As frmEdit
-        Dim fn As New frmEdit()
-        With fn
-            .PrnFileName = WritePrintFile(dir, "a.spf", lines)
-            .FontName = "ＭＳ 明朝"
-            .FontSize = 10.5
-            .HelpFile = ""
-            .g_pSecBuf.AddRange(secs)
-            .Show()
-        End With
-        Pump()
-        Return fn
-    End Function
+    ''' <summary>
+    ''' lines の印刷ファイル a.spf を dir に書いてプレビューで開き、EditInPreview で body をしてからプレビューを閉じる。
+    ''' </summary>
+    Friend Sub EditFile(ByVal dir As String, ByVal lines() As String, ByVal body As Action(Of frmEdit), Optional ByVal answer As String = "No")
+        Dim pv As Preview = OpenPreview(WritePrintFile(dir, "a.spf", lines))
+        Try
+            EditInPreview(pv, body, answer)
+        Finally
+            pv.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' プレビューの 編集 を押し、プログラムと同じく ShowDialog で開いた frmEdit で body をする。まだ開いて
+    ''' いれば 編集終了 で閉じ、変更の問いに answer (body が失敗した時は いいえ)。body の失敗はその後で投げる。
+    ''' </summary>
+    Friend Sub EditInPreview(ByVal pv As Preview, ByVal body As Action(Of frmEdit), Optional ByVal answer As String = "No")
+        Dim failure As Exception = Nothing
+        Using d As New UiDriver(Function(f)
+                                    If Not TypeOf f Is frmEdit Then Return False
+                                    f.BeginInvoke(New Action(Sub()
+                                                                 Dim fn As frmEdit = CType(f, frmEdit)
+                                                                 Pump()
+                                                                 Try
+                                                                     body(fn)
+                                                                 Catch ex As Exception
+                                                                     failure = ex
+                                                                 End Try
+                                                                 If fn.Visible Then
+                                                                     Using m As New UiDriver(Function(g) g.GetType().Name = "MessageBoxForm" AndAlso UiDriver.Click(g, If(failure Is Nothing, answer, "No")))
+                                                                         fn.cmdClose.PerformClick()
+                                                                     End Using
+                                                                 End If
+                                                             End Sub))
+                                    Return True
+                                End Function)
+            pv.cmdEdit.PerformClick()
+        End Using
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
 
     ''' <summary>編集ツールのパレット (frmEdit の非公開の mEditTool)。</summary>
     Friend Function Tool(ByVal fn As frmEdit) As frmEditTool
@@ -40,17 +67,9 @@ Friend Module EditSession
         Return fn.rtbEdit.Text.Replace(vbCrLf, "|")
     End Function
 
-    ''' <summary>見出しツリーの上位のノード i をクリックする。</summary>
-    Friend Sub ClickNode(ByVal fn As frmEdit, ByVal i As Integer)
-        Invoke(fn.tvOutline, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(fn.tvOutline.Nodes(i), MouseButtons.Left, 1, 0, 0))
-    End Sub
-
-    ''' <summary>編集を捨てて閉じる (変更の問いには No)。</summary>
-    Friend Sub CloseEditor(ByVal fn As frmEdit)
-        Using d As New UiDriver(Function(f) UiDriver.Click(f, "No"))
-            fn.cmdClose.PerformClick()
-        End Using
-        fn.Dispose()
+    ''' <summary>見出しツリーのノードをクリックする。</summary>
+    Friend Sub ClickNode(ByVal fn As frmEdit, ByVal node As TreeNode)
+        Invoke(fn.tvOutline, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0))
     End Sub
 
     ''' <summary>非公開のフィールドかプロパティの値。</summary>

@@ -22,7 +22,7 @@ Public Class EditTableTests
                                     End If
                                     Return UiDriver.Click(f, "Yes")      ' 選択された表を変更しますか？
                                 End Function)
-            Tool(fn).cmdTable.PerformClick()
+            UiDriver.Press(Tool(fn).cmdTable)
             Return d.Shown
         End Using
     End Function
@@ -45,32 +45,59 @@ Public Class EditTableTests
 
     <Fact>
     Public Sub NewTable_EditedInTheTableEditor_IsWrittenBackAsTableCode()
-        Dim fn As frmEdit = OpenEditor(NewFolder(), {"abc", "def"})
         Dim seen As New List(Of Object)
-        Sel(fn, 5, 0)
-        InsertTable(fn, Sub(t)
-                            Pick(t.vsfHeader, 0, 0) : Type(t.vsfHeader, "品名") : t.tRIGHT.PerformClick()
-                            Pick(t.vsfLoop, 1, 0) : t.ROWDEL.PerformClick()
-                            Pick(t.vsfLoop, 0, 0, 0, 1) : t.MERGE.PerformClick()
-                            Pick(t.vsfLoop, 0, 0, 0, 2) : t.枠なし.PerformClick()
-                            Pick(t.vsfHeader, 0, 2) : t.COLINS.PerformClick()
-                            Using w As New UiDriver(Function(g)
-                                                        If Not TypeOf g Is frmColWid Then Return False
-                                                        CType(g, frmColWid).txtWid.Text = "25"
-                                                        Return UiDriver.Click(g, "O K")
-                                                    End Function)
-                                Pick(t.vsfLoop, 0, 3) : t.列幅.PerformClick()
-                            End Using
-                            seen.AddRange({t.vsfHeader.GetData(0, 0), t.vsfLoop.Rows.Count, t.vsfLoop.Cols.Count})
-                        End Sub)
+        Dim code As String = ""
+        EditFile(NewFolder(), {"abc", "def"},
+                 Sub(fn)
+                     Sel(fn, 5, 0)
+                     InsertTable(fn, Sub(t)
+                                         Pick(t.vsfHeader, 0, 0) : Type(t.vsfHeader, "品名") : t.tRIGHT.PerformClick()
+                                         Pick(t.vsfLoop, 1, 0) : t.ROWDEL.PerformClick()
+                                         Pick(t.vsfLoop, 0, 0, 0, 1) : t.MERGE.PerformClick()
+                                         Pick(t.vsfLoop, 0, 0, 0, 2) : t.枠なし.PerformClick()
+                                         Pick(t.vsfHeader, 0, 2) : t.COLINS.PerformClick()
+                                         Using w As New UiDriver(Function(g)
+                                                                     If Not TypeOf g Is frmColWid Then Return False
+                                                                     CType(g, frmColWid).txtWid.Text = "25"
+                                                                     Return UiDriver.Click(g, "O K")
+                                                                 End Function)
+                                             Pick(t.vsfLoop, 0, 3) : t.列幅.PerformClick()
+                                         End Using
+                                         seen.AddRange({t.vsfHeader.GetData(0, 0), t.vsfLoop.Rows.Count, t.vsfLoop.Cols.Count})
+                                     End Sub)
+                     code = TextOf(fn)
+                 End Sub)
         Assert.Equal({"品名", 1, 4}, seen)
-        Dim code As String = TextOf(fn)
         Assert.StartsWith("abc|<TABLE ROW=2, COL=4>|  <COLWIDTH=10, SCOL=0, ECOL=2>|  <COLWIDTH=25, SCOL=3, ECOL=3>|  <HEADER>|", code)
         For Each line In {"<TD=品名, ROW=0, SCOL=0, ECOL=0, ALIGN=RIGHT>", "<TL=0, SROW=1, SCOL=0, EROW=1, ECOL=3>", "<TD=, ROW=1, SCOL=0, ECOL=1, ALIGN=CENTER>"}
             Assert.Contains("|    " & line & "|", code)
         Next
         Assert.EndsWith("|  </LOOP>|</TABLE>|def|", code)
-        CloseEditor(fn)
+    End Sub
+
+    ''' <summary>
+    ''' 挿入した行 (罫線無し) の上下の罫線は、書いた表のコードを読み戻して編集し直しても残る。
+    ''' </summary>
+    <Fact>
+    Public Sub InsertedRow_KeepsTheRulesAroundItWhenTheTableIsEditedAgain()
+        Dim codes As New List(Of String)
+        EditFile(NewFolder(), {"abc", "def"},
+                 Sub(fn)
+                     Sel(fn, 5, 0)
+                     InsertTable(fn, Sub(t)
+                                         Pick(t.vsfLoop, 1, 0) : t.ROWINS.PerformClick()
+                                     End Sub)
+                     codes.Add(TextOf(fn))
+                     For Each cell In {"品名", "数量"}
+                         Sel(fn, fn.rtbEdit.Text.IndexOf("<LOOP>"), 0)
+                         InsertTable(fn, Sub(t)
+                                             Pick(t.vsfHeader, 0, 0) : Type(t.vsfHeader, cell)
+                                         End Sub)
+                         codes.Add(TextOf(fn))
+                     Next
+                 End Sub)
+        Assert.Contains("|  <LOOP>|", codes(0))
+        Assert.Equal(codes(0).Replace("|  </HEADER>|", "|    <TD=数量, ROW=0, SCOL=0, ECOL=0, ALIGN=CENTER>|  </HEADER>|"), codes(2))
     End Sub
 
     ''' <summary>既存の表: 何も変えなければそのまま戻り、結合は ECOL で書かれ、編集終了で いいえ なら元のまま。</summary>
@@ -82,23 +109,28 @@ Public Class EditTableTests
                      "    <TL=11, SROW=1, SCOL=0, EROW=2, ECOL=2>", "    <TD=合計, ROW=2, SCOL=0, ECOL=1, ALIGN=CENTER>",
                      "  </LOOP>", "</TABLE>"}
         Dim src As String = "abc|" & String.Join("|", table) & "|def|"
-        Dim fn As frmEdit = OpenEditor(NewFolder(), {"abc"}.Concat(table).Concat({"def"}).ToArray())
-        Sel(fn, 30, 0)
-        Assert.Contains("選択された表を変更しますか？", InsertTable(fn, Sub(t) Pump())(0))
-        Assert.Equal(src, TextOf(fn))
+        Dim texts As New List(Of String)
+        Dim asked As String = ""
+        EditFile(NewFolder(), {"abc"}.Concat(table).Concat({"def"}).ToArray(),
+                 Sub(fn)
+                     Sel(fn, 30, 0)
+                     asked = InsertTable(fn, Sub(t) Pump())(0)
+                     texts.Add(TextOf(fn))
 
-        Sel(fn, 30, 0)
-        InsertTable(fn, Sub(t)
-                            Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
-                        End Sub, "No")
-        Assert.Equal(src, TextOf(fn))
+                     Sel(fn, 30, 0)
+                     InsertTable(fn, Sub(t)
+                                         Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
+                                     End Sub, "No")
+                     texts.Add(TextOf(fn))
 
-        Sel(fn, 30, 0)
-        InsertTable(fn, Sub(t)
-                            Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
-                        End Sub)
-        Assert.Equal(src.Replace("|    <TD=合計", "|    <TD=, ROW=1, SCOL=1, ECOL=2, ALIGN=CENTER>|    <TD=合計"), TextOf(fn))
-        CloseEditor(fn)
+                     Sel(fn, 30, 0)
+                     InsertTable(fn, Sub(t)
+                                         Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
+                                     End Sub)
+                     texts.Add(TextOf(fn))
+                 End Sub)
+        Assert.Contains("選択された表を変更しますか？", asked)
+        Assert.Equal({src, src, src.Replace("|    <TD=合計", "|    <TD=, ROW=1, SCOL=1, ECOL=2, ALIGN=CENTER>|    <TD=合計")}, texts)
     End Sub
 
 End Class

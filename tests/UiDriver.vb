@@ -66,6 +66,31 @@ Public Class UiDriver
         Return False
     End Function
 
+    ''' <summary>
+    ''' 利用者のようにマウスで c の中央をクリックする (xdotool が X に送る)。使えない窓へのクリックは
+    ''' 届かない。クリックが処理される間 (開いたダイアログも含め) メッセージを回す。
+    ''' </summary>
+    Public Shared Sub Press(ByVal c As Control)
+        PressAt(c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2)))
+    End Sub
+
+    ''' <summary>メニューの項目をマウスでクリックする。</summary>
+    Public Shared Sub Press(ByVal item As ToolStripItem)
+        PressAt(item.Owner.PointToScreen(New Point(item.Bounds.X + item.Bounds.Width \ 2, item.Bounds.Y + item.Bounds.Height \ 2)))
+    End Sub
+
+    Private Shared Sub PressAt(ByVal p As Point)
+        Using x As Process = Process.Start(New ProcessStartInfo("xdotool", String.Format("mousemove {0} {1} click 1", p.X, p.Y)) With {.UseShellExecute = False})
+            While Not x.HasExited
+                Application.DoEvents()
+            End While
+        End Using
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Stop()
         m_Timer.Dispose()
