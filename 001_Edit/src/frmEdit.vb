@@ -543,6 +543,8 @@ Public Class frmEdit
 										  ' sits left of the image grid, below the menu.
 										  mEditTool.SetBounds(.Width - .vsfGrap.Width - mEditTool.Width, .cbEdit.Top + .cbEdit.Height * 2, 0, 0, BoundsSpecified.X Or BoundsSpecified.Y)
 									  End With
+									  ' The palette shown last has taken the keyboard: it goes back to the text.
+									  rtbEdit.Focus()
 								  End Sub))
 
 		' リッチテキストボックの行数を取得
