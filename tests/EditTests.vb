@@ -14,6 +14,7 @@ Public Class EditTests
         EditFile(dir, {"<OUTLINE SEC=1>概要</OUTLINE>", "本文<BR>", "<IMG SRC=""p.png"" SIZE=50% ALIGN=CENTER>", "<OUTLINE SEC=1>図</OUTLINE>"},
                  Sub(fn)
                      Assert.StartsWith("<OUTLINE SEC=1>概要</OUTLINE>" & NL & "本文<BR>", fn.rtbEdit.Text)
+                     Assert.True(fn.rtbEdit.Focused, "開いた時のキーボードは本文へ")
                      Assert.Equal({"第1章 概要", "第2章 図"}, fn.tvOutline.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                      Assert.Equal(1, fn.vsfGrap.Rows.Count)
                      Assert.Equal({"p.png"}, CType(Member(fn, "m_ImgList"), List(Of String)))
