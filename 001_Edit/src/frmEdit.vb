@@ -1160,4 +1160,10 @@ Public Class frmEdit
 		rtbEdit.Focus()
 	End Sub
 
+	' A click in the text takes the keyboard back from a dialog that had it (Mono without a window
+	' manager does not give it back).
+	Private Sub rtbEdit_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles rtbEdit.MouseDown
+		rtbEdit.Focus()
+	End Sub
+
 End Class
