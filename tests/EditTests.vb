@@ -173,6 +173,10 @@ Public Class EditTests
                              Assert.Contains("帳票データが変更されています。印刷プレビューに反映しますか？", d.Shown.Single())
                          End Using
                          Assert.Equal(answer = "Cancel", fn.Visible)
+                         If answer = "Cancel" Then
+                             UiDriver.PressAt(fn.rtbEdit.PointToScreen(New Point(5, 5)))    ' パレットの外
+                             Assert.True(fn.rtbEdit.Focused, "本文をクリックすればキーボードは本文へ")
+                         End If
                          Assert.Equal(If(answer = "Yes", 1, 0), fn.EndState)
                          Assert.Equal(If(answer = "Yes", "abc" & NL & "<RP>" & NL, "abc" & NL), IO.File.ReadAllText(file, SJis))
                      End Sub)

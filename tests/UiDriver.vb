@@ -79,7 +79,8 @@ Public Class UiDriver
         PressAt(item.Owner.PointToScreen(New Point(item.Bounds.X + item.Bounds.Width \ 2, item.Bounds.Y + item.Bounds.Height \ 2)))
     End Sub
 
-    Private Shared Sub PressAt(ByVal p As Point)
+    ''' <summary>画面の点 p をマウスでクリックする。</summary>
+    Public Shared Sub PressAt(ByVal p As Point)
         Using x As Process = Process.Start(New ProcessStartInfo("xdotool", String.Format("mousemove {0} {1} click 1", p.X, p.Y)) With {.UseShellExecute = False})
             While Not x.HasExited
                 Application.DoEvents()
