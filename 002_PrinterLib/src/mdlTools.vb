@@ -2,7 +2,7 @@ Imports System.Runtime.CompilerServices
 
 ''' <summary>
 ''' Shared helpers for parsing the tag markup and converting units and text. Buffer pointers are
-''' 1-based. Substring calls raise past the end, while StrIncPre returns "" there.
+''' 1-based. A read past the end gives "", as StrIncPre does.
 ''' </summary>
 Public Class mdlTools
   ' Text recogniser state codes
@@ -83,14 +83,14 @@ Public Class mdlTools
     Dim wLen As Integer
     Dim wRet As String
 
-    ch = strBuf.Substring(nBufPnt - 1, 1)
+    ch = Mid(strBuf, nBufPnt, 1)
     If ch = ">" Or ch = "," Then
       StrIncPre(strBuf, nBufPnt)
     End If
     cp = nBufPnt
     wLen = 0
     Do
-      ch = strBuf.Substring(nBufPnt - 1, 1)
+      ch = Mid(strBuf, nBufPnt, 1)
       ' The empty check must come before IsWhite, since Asc raises on an empty string.
       If ch = ">" Or ch = "" Or ch = "," Then Exit Do
       If ch = "=" Or IsWhite(ch) Then Exit Do
@@ -122,7 +122,7 @@ Public Class mdlTools
     Dim fcc As Integer
     fcc = Len(strBuf)
     nLeng = 0
-    ch = strBuf.Substring(nBufPnt - 1, 1)
+    ch = Mid(strBuf, nBufPnt, 1)
     Do While (IsWhite(ch))
       ch = StrIncPre(strBuf, nBufPnt)
     Loop
@@ -131,7 +131,7 @@ Public Class mdlTools
       Return wRet
     End If
     StrIncPre(strBuf, nBufPnt)
-    ch = strBuf.Substring(nBufPnt - 1, 1)
+    ch = Mid(strBuf, nBufPnt, 1)
     Do While (IsWhite(ch))
       ch = StrIncPre(strBuf, nBufPnt)
     Loop
@@ -143,7 +143,7 @@ Public Class mdlTools
     End If
     cp = nBufPnt
     Do
-      ch = strBuf.Substring(nBufPnt - 1, 1)
+      ch = Mid(strBuf, nBufPnt, 1)
       ' An unterminated quote yields "", while an unquoted value may run to the end of the text.
       If ch = "" Then
         If qch = "" Then
@@ -190,14 +190,10 @@ Public Class mdlTools
     c = Asc(ch)
     Return ((&H30S <= c And c <= &H39S))
   End Function
-  ''' <summary>
-  ''' The range 0x41 to 0x7A also takes the characters [ \ ] ^ _ and the backquote between Z and
-  ''' a.
-  ''' </summary>
   Public Shared Function IsAlpha(ByVal ch As String) As Boolean
     Dim c As Short
     c = Asc(ch)
-    Return ((&H41S <= c And c <= &H7AS))
+    Return ((&H41S <= c And c <= &H5AS) Or (&H61S <= c And c <= &H7AS))
   End Function
   ''' <summary>
   ''' Characters that take two bytes in Shift_JIS are written as two \'xx escapes from their
@@ -232,7 +228,7 @@ Public Class mdlTools
   Public Shared Function StrDecPre(ByVal strBuf As String, ByRef npnt As Integer) As String
     Dim wRet As String
     npnt = npnt - 1
-    If npnt >= 0 Then
+    If npnt > 0 Then
       wRet = strBuf.Substring(npnt - 1, 1)
     Else
       wRet = ""
@@ -244,7 +240,7 @@ Public Class mdlTools
   ''' </summary>
   Public Shared Function StrDecPost(ByVal strBuf As String, ByRef npnt As Integer) As String
     Dim wRet As String
-    If npnt >= 0 Then
+    If npnt > 0 Then
       wRet = strBuf.Substring(npnt - 1, 1)
     Else
       wRet = ""
@@ -282,7 +278,7 @@ Public Class mdlTools
 
     ' Saved so UnGetToken can rewind exactly one token.
     nLastBufPnt = nBufPnt
-    ch = strBuf.Substring(nBufPnt - 1, 1)
+    ch = Mid(strBuf, nBufPnt, 1)
     strTokenVal = ch
     ' A '<' that RecogniseTag rejects with PCDATA falls through and is returned as plain text.
     If ch = "<" Then
@@ -316,7 +312,7 @@ Public Class mdlTools
   ''' </summary>
   Public Shared Sub SwallowAttributes(ByVal strBuf As String, ByRef nBufPnt As Integer)
     Dim ch As String
-    ch = strBuf.Substring(nBufPnt - 1, 1)
+    ch = Mid(strBuf, nBufPnt, 1)
     Do While ch <> vbNullString And ch <> ">"
       ch = StrIncPre(strBuf, nBufPnt)
     Loop
@@ -436,11 +432,11 @@ Public Class mdlTools
     Return wRet
   End Function
   ''' <summary>
-  ''' Reads, then advances, with no end check.
+  ''' Reads, then advances. Past the end it reads "".
   ''' </summary>
   Public Shared Function StrIncPost(ByRef strBuf As String, ByRef npnt As Integer) As String
     Dim wRet As String
-    wRet = strBuf.Substring(npnt - 1, 1)
+    wRet = Mid(strBuf, npnt, 1)
     npnt = npnt + 1
     Return wRet
   End Function
@@ -506,6 +502,10 @@ Public Class mdlTools
     Dim p2 As Integer = ss1.Length
     If p2 < p1 Then
       '比較元終端指定は範囲外
+      Return -1
+    End If
+    If p2 < (startindex + p1) Then
+      '比較元開始位置と比較終端位置を計算して終端が越えた値が指定されている場合
       Return -1
     End If
 

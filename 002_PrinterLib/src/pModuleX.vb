@@ -83,7 +83,7 @@ Public Class PModuleX
             cExt = ".pdf"
         ElseIf nSaveMode = mdlDefinesT.ENUM_RUNMODE.runModePrint Then
             cTitle = "ファイル名を付けて保存"
-            cCaption = "SOGOｵﾘｼﾞﾅﾙﾌｧｲﾙ (*.prn)|*.prn|印刷ファイル (*.spf)|*.spf|"
+            cCaption = "SOGOｵﾘｼﾞﾅﾙﾌｧｲﾙ (*.prn)|*.prn|印刷ファイル (*.spf)|*.spf"
             cExt = ".prn"
         ElseIf nSaveMode = mdlDefinesT.ENUM_RUNMODE.runModeWord Then
             cTitle = "Word形式で保存"
@@ -178,6 +178,8 @@ L0:
             rectCh = fragment.GetCharRect(i)
             ret = ret + rectCh.Width
         Next
+        rp.Style.Font.Dispose()
+        doc.Dispose()
         Return ret
     End Function
     '************************************************************
@@ -206,6 +208,8 @@ L0:
         End With
         fragment = rp.Fragments(0)
         rectCh = fragment.GetCharRect(0)
+        rp.Style.Font.Dispose()
+        doc.Dispose()
         Return rectCh.Height
     End Function
 
@@ -216,12 +220,15 @@ L0:
         ' FileStreamを開く
         Dim fs As New FileStream(filename, FileMode.Open, _
             FileAccess.Read)
-
-        ' ImageオブジェクトにStreamを指定して生成
-        Dim img As System.Drawing.Image = Drawing.Image.FromStream(fs) ''20140422
+        ' Imageが使い続けるメモリ上の写し
+        Dim ms As New MemoryStream()
+        fs.CopyTo(ms)
 
         ' Streamを閉じる
         fs.Close()
+
+        ' ImageオブジェクトにStreamを指定して生成
+        Dim img As System.Drawing.Image = Drawing.Image.FromStream(ms) ''20140422
 
         Return img
     End Function
@@ -247,13 +254,15 @@ L0:
         For i = iPos + 1 To Len(strImgTag) - 1
             cDelim = strImgTag.Substring(i - 1, 1)
             ' Leading white space is skipped. The first other character decides the closing
-            ' delimiter: a double quote, or otherwise Chr(44), a comma.
+            ' delimiter: a double quote, or otherwise Chr(44), a comma, and then it is the name's first
+            ' character.
             If cWord = "" Then 'NULLSTRING THEN
                 If mdlTools.IsWhite(cDelim) = False Then
                     If cDelim = Chr(34) Then
                         cWord = Chr(34)
                     Else
                         cWord = Chr(44)
+                        fullPicFileName = cDelim
                     End If
                 End If
             Else
