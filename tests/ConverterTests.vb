@@ -11,6 +11,22 @@ Imports Xunit
 Public Class ConverterTests
 
     <Fact>
+    Public Sub WordInstall_IsFoundFromTheQuotedOpenCommand()
+        Dim exe As String = Path.Combine(NewFolder(), "WINWORD.EXE")
+        File.WriteAllText(exe, "")
+        Using k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("Word.Document\shell\open\command")
+            k.SetValue("", """" & exe & """ /n")
+        End Using
+        Try
+            Dim args As Object() = {""}
+            Assert.True(CBool(CallMain("ChkWordInst", args)))
+            Assert.Equal(exe, args(0))
+        Finally
+            Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("Word.Document")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ConnectData_HoldsTheSettingsInTheirOrder()
         CallMain("InitProtectProg")
         Assert.False(g_bPrtProg)

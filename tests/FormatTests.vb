@@ -35,6 +35,7 @@ Public Class FormatTests
         Dim after As List(Of String) = PageTexts(pv)
         Dim laidOutSize As Single = pv.c1PrintDocument1.Style.Font.Size
         Dim enabled As Boolean = pv.Enabled
+        Dim shown As Boolean = pv.Controls.Find("c1PrintPreviewControl1", True)(0).Visible
         pv.Close()
 
         Assert.Equal(3, before.Count)
@@ -44,6 +45,7 @@ Public Class FormatTests
         Assert.Equal(16.0F, laidOutSize)
         Assert.Equal("16pt", shownSize)
         Assert.True(enabled)
+        Assert.True(shown)
     End Sub
 
     <Fact>

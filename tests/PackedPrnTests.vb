@@ -30,6 +30,22 @@ Public Class PackedPrnTests
     End Sub
 
     <Fact>
+    Public Sub DocumentSave_WithAMissingPicture_WritesTheWholeFile()
+        Dim dir As String = NewFolder()
+        mtTxtCtrl.buf = New List(Of String)
+        g_nRunMode = ENUM_RUNMODE.runmodePreview
+        g_strPrnFile = WritePrintFile(dir, "a.spf", "本文<BR>", "<IMG SRC=""none.png"">", "後の行<BR>")
+        ReadPrnFile()
+        Dim prn As String = WinPath(Path.Combine(dir, "a.prn"))
+        Assert.Equal(0, DocumentSave(prn))
+
+        Assert.Equal(0, DocumentOpen(prn, False))
+
+        Assert.Equal("後の行<BR>", mtTxtCtrl.buf(2))
+        AppExit()
+    End Sub
+
+    <Fact>
     Public Sub DocumentOpen_OfAFileWithoutThePackedHeader_SaysSoFromThePreview()
         Dim dir As String = NewFolder()
         Dim spf As String = WritePrintFile(dir, "b.prn", "本文<BR>")

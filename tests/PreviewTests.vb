@@ -12,8 +12,10 @@ Public Class PreviewTests
         Dim pv As Preview = OpenPreview(ExampleFile())
         Dim doc As C1PrintDocument = pv.c1PrintDocument1
         Dim pages As List(Of String) = PageTexts(pv)
+        Dim shown As Boolean = pv.Controls.Find("c1PrintPreviewControl1", True)(0).Visible
         pv.Close()
 
+        Assert.True(shown)
         Assert.Equal(3, pages.Count)
         ' 目次のページ: 見出しに節番号が付き、ページ番号が続く
         Assert.StartsWith("目　次第1章 概要・", pages(0))
@@ -66,6 +68,27 @@ Public Class PreviewTests
 
         Assert.StartsWith("前後", pages(0))
         Assert.Equal({"0:一致する制御文字がありません。", "1:タグの終端記号＞がありません。"}, errs)
+    End Sub
+
+    <Fact>
+    Public Sub Markup_UnderlinedSuperscriptAndUnderlineInACentredLine_AreWrittenOnce()
+        Dim pv As Preview = OpenPreview(WritePrintFile(NewFolder(), "u.spf", "前<UDL><SUP>2</SUP></UDL>後<BR>", "<CENTER>中<UDL>央</UDL></CENTER>"))
+        Dim pages As List(Of String) = PageTexts(pv)
+        pv.Close()
+
+        ' 下のページ番号 1 まで
+        Assert.Equal("前2後中央1", pages(0))
+    End Sub
+
+    <Fact>
+    Public Sub Markup_PictureNamedWithoutQuotes_IsLaidOut()
+        Dim dir As String = NewFolder()
+        WritePicture(dir, "p.png", Color.Green)
+        Dim pv As Preview = OpenPreview(WritePrintFile(dir, "i.spf", "<IMG SRC=p.png, SIZE=50%, ALIGN=CENTER>"))
+        Dim found As Boolean = pv.c1PrintDocument1.Pages(0).Items.OfType(Of ImageItem)().Any()
+        pv.Close()
+
+        Assert.True(found)
     End Sub
 
 End Class

@@ -100,9 +100,13 @@ Friend Class CRegistry
                     WriteProfileString = False
                     Exit Function
                 End If
-                ' DeleteSubKey throws if the section is absent or has subkeys of its own.
-                hAppKey.DeleteSubKey(lpszSection)
-                hAppKey.Close()
+                ' DeleteSubKey throws if the section is absent or has subkeys of its own; the key is
+                ' closed either way.
+                Try
+                    hAppKey.DeleteSubKey(lpszSection)
+                Finally
+                    hAppKey.Close()
+                End Try
             ElseIf lpszValue = "" Then
                 hSecKey = GetSectionKey(lpszSection)
                 If hSecKey Is Nothing Then
@@ -168,9 +172,12 @@ Friend Class CRegistry
                 GetProfileString = lpszDefault
             Else
                 ' DirectCast throws InvalidCastException if the entry is not a string, for example
-                ' a DWORD written by WriteProfileInt.
-                strValue = DirectCast(hSecKey.GetValue(lpszEntry), String)
-                hSecKey.Close()
+                ' a DWORD written by WriteProfileInt; the key is closed either way.
+                Try
+                    strValue = DirectCast(hSecKey.GetValue(lpszEntry), String)
+                Finally
+                    hSecKey.Close()
+                End Try
                 If (strValue Is Nothing) Then
                     GetProfileString = lpszDefault
                     Return GetProfileString
@@ -248,7 +255,7 @@ Friend Class CRegistry
             newKey2 = key1.CreateSubKey(m_pszRegistryKey)
             If newKey2 IsNot Nothing Then
                 newKey3 = newKey2.CreateSubKey(m_pszProfileName)
-                If newKey2 IsNot Nothing Then
+                If newKey3 IsNot Nothing Then
                     newKey3.Close()
                 End If
                 newKey2.Close()

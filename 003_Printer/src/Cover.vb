@@ -62,9 +62,12 @@ Public Class Cover
     Public Sub Read(ByVal FileName As String)
         Dim xmlserialize As New XmlSerializer(GetType(Cover))
         Dim sr As New System.IO.StreamReader(FileName, New System.Text.UTF8Encoding(False))
-        Dim loaded As Cover = DirectCast(xmlserialize.Deserialize(sr), Cover)
-
-        sr.Close()
+        Dim loaded As Cover
+        Try
+            loaded = DirectCast(xmlserialize.Deserialize(sr), Cover)
+        Finally
+            sr.Close()
+        End Try
         ' Values are copied into this instance, so existing references see the loaded settings.
         ' Ver is not copied.
         With loaded

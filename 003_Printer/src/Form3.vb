@@ -519,8 +519,8 @@ Friend Class Form3
     Private Sub txtSectionNo_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtSectionNo.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        ' Only 0 to 9 pass. Every other character, backspace included, is discarded.
-        If Not (Asc("0") <= KeyAscii And KeyAscii <= Asc("9")) Then
+        ' Only 0 to 9 and backspace (8) pass. Every other character is discarded.
+        If Not (Asc("0") <= KeyAscii And KeyAscii <= Asc("9")) And KeyAscii <> 8 Then
             KeyAscii = 0
         End If
 

@@ -25,8 +25,8 @@ Partial Module Module1
     Public m_Toc As RenderToc        '目次
 #End Region
 
-    Const InTWIPS As Short = 0
-    Const InPOINT As Short = 0
+    Const InTWIPS As Short = 1440
+    Const InPOINT As Short = 72
 
     '--<文字サイズ>---------------------------------------------------------------'
     ' 1-BASESIZE_TEXT_MULTI*,BASESIZE_TEXT*のテスト文字の大きさから
@@ -233,13 +233,13 @@ Partial Module Module1
             Dim wstrOut As String
 
             wstr = strLineBuf
-            wstr.Replace(vbLf, "")
+            wstr = wstr.Replace(vbLf, "")
             wstrOut = ""
             wInd = 1
             ' The text is split at CR. Each piece is wrapped in the decoration tags, and the
             ' pieces are joined with <br>.
             Do
-                wInd2 = wstr.IndexOf(vbCr) + 1
+                wInd2 = wstr.IndexOf(vbCr, wInd - 1) + 1
 
                 If wInd2 >= 1 Then
                     ss = wstr.Substring(wInd - 1, wInd2 - wInd)
@@ -283,7 +283,7 @@ Partial Module Module1
 
                 If wInd2 >= 1 Then
                     wInd = wInd2 + 1
-                    If Len(wstr) > wInd Then
+                    If Len(wstr) >= wInd Then
                         Continue Do
                     End If
                 End If
@@ -399,6 +399,7 @@ Partial Module Module1
         ' A missing file or empty name ends the routine without recording an error.
         If strImagePathBitMap = "" Or File.Exists(strImagePath) = False Then
             'ないならエラー、気にせずデフォルトでリターン
+            ChDir(strPathCur)
             Exit Sub
         End If
 
@@ -1071,6 +1072,7 @@ Partial Module Module1
 
         Dim FeedOut As Boolean
         Dim Y2twips As Integer
+        Y2twips = Xtwips
 
         With mdlMain.frmPreview.c1PrintDocument1
             FeedOut = False
@@ -1389,7 +1391,8 @@ Partial Module Module1
             End If
 
             If StrCompLenR(strTarget, nCurLine - 1, "<BR>", StringComparison.CurrentCultureIgnoreCase) = 0 Then
-                nCurLine = nCurLine + 3
+                nCurLine = nCurLine + 4
+                Continue While
             End If
 
             wstr = wstr + Son
@@ -2529,14 +2532,14 @@ Partial Module Module1
         strBuilder.Clear()
         Point_S = 1
         While Point_S <= CtrlMoji.Length
-            pos_e = CtrlMoji.IndexOf(CutStr, Point_S) + 1
+            pos_e = CtrlMoji.IndexOf(CutStr, Point_S - 1) + 1
             If pos_e >= 1 Then
                 If pos_e > Point_S Then
                     strBuilder.Append(CtrlMoji.Substring(Point_S - 1, pos_e - Point_S))
                 End If
 
                 TargetPoint = GetMojiPos(CtrlMoji.Substring(pos_e - 1, CtrlMoji.Length - pos_e + 1), ">")
-                Point_S = pos_e + TargetPoint + 1
+                Point_S = pos_e + TargetPoint
 
             Else
                 strBuilder.Append(CtrlMoji.Substring(Point_S - 1, CtrlMoji.Length - Point_S + 1))
@@ -2558,7 +2561,7 @@ Partial Module Module1
         Point_S = 1
         While Point_S <= CtrlMoji.Length
 
-            pos_e = CtrlMoji.IndexOf(CutStrS, Point_S) + 1
+            pos_e = CtrlMoji.IndexOf(CutStrS, Point_S - 1) + 1
             If pos_e < 1 Then
                 Exit While
             End If
@@ -2569,6 +2572,9 @@ Partial Module Module1
             If TargetPoint >= 1 Then
                 strBuilder.Append(CtrlMoji.Substring((pos_e + CutStrS.Length - 1), TargetPoint - pos_e - CutStrS.Length))
                 Point_S = TargetPoint + CutStrS.Length + 1
+            Else
+                Point_S = pos_e
+                Exit While
             End If
         End While
         If Point_S <= CtrlMoji.Length Then
@@ -2587,7 +2593,7 @@ Partial Module Module1
         Point_S = 1
         While Point_S <= CtrlMoji.Length
 
-            pos_e = CtrlMoji.IndexOf(CutStrS, Point_S, StringComparison.CurrentCultureIgnoreCase) + 1
+            pos_e = CtrlMoji.IndexOf(CutStrS, Point_S - 1, StringComparison.CurrentCultureIgnoreCase) + 1
             If pos_e < 1 Then
                 Exit While
             End If
@@ -2597,6 +2603,8 @@ Partial Module Module1
 
                 cnt += pos_e2 - pos_e - CutStrS.Length
                 Point_S = pos_e2 + CutStrS.Length + 1
+            Else
+                Exit While
             End If
         End While
 
@@ -2826,7 +2834,8 @@ Partial Module Module1
             Loop While m = wtTblL.LCellSR(nPos)
 
             nStart = nEnd + 1
-            nEnd = nPos - 1
+            ' 最後の行まで同じ開始行なら、最後の行も含める
+            nEnd = IIf(m = wtTblL.LCellSR(nPos), nPos, nPos - 1)
             For i = nStart To nEnd
                 tmp = wtTblL.LCellSC(i)
                 k = i
@@ -3105,50 +3114,9 @@ Partial Module Module1
                 End If
             Else   'プリント
 
-                If mtTxtCtrl.bOverln Then
-                    If IsNothing(m_Rp) Then
-                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
-                    End If
-                    Dim txt As ParagraphText = New ParagraphText(strBuf)
-                    m_Rp.Content.Add(txt)
-                    WriteFlag = True
-                End If
-
-                If mtTxtCtrl.bUnderln Then
-                    If IsNothing(m_Rp) Then
-                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
-                    End If
-                    Dim txt As ParagraphText = New ParagraphText(strBuf)
-                    txt.Style.FontUnderline = True
-                    m_Rp.Content.Add(txt)
-                    WriteFlag = True
-                    'アンダーライン問題
-                    mdlDefines.mtTxtCtrl.RP = -1
-                End If
-
-                If mtTxtCtrl.bSuper Then
-                    If IsNothing(m_Rp) Then
-                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
-                    End If
-                    m_Rp.Content.Add(New ParagraphText(strBuf, TextPositionEnum.Superscript))
-                    WriteFlag = True
-                    mdlDefines.mtTxtCtrl.RP = -1
-
-                End If
-
-                If mtTxtCtrl.bSub Then
-                    If IsNothing(m_Rp) Then
-                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
-                    End If
-                    m_Rp.Content.Add(New ParagraphText(strBuf, TextPositionEnum.Subscript))
-                    WriteFlag = True
-                    mdlDefines.mtTxtCtrl.RP = -1
-
-                End If
-
                 ' The aligned line gets a paragraph of its own. Pending text is flushed first,
-                ' the line is added with its alignment, and it is flushed again, so the
-                ' alignment does not spread to neighbouring text.
+                ' the line is added with its alignment and its style below, and it is flushed
+                ' again, so the alignment does not spread to neighbouring text.
                 If mtTxtCtrl.SingleAlignEvent <> 0 Then
                     '1行単位の場合
                     ' 待避していた段落を追加してから処理する
@@ -3165,14 +3133,49 @@ Partial Module Module1
                     Else
                         m_Rp.Style.TextAlignHorz = AlignHorzEnum.Right   '右寄せ追加
                     End If
+                End If
 
-                    m_Rp.Content.Add(New ParagraphText(strBuf))
-
-                    ConFlush(mdlMain.frmPreview.c1PrintDocument1)
-                    NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
-
+                ' Each run is written once: underline takes the superscript or subscript
+                ' position with it, and overline is written as plain text.
+                If mtTxtCtrl.bOverln And Not (mtTxtCtrl.bUnderln Or mtTxtCtrl.bSuper Or mtTxtCtrl.bSub) Then
+                    If IsNothing(m_Rp) Then
+                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
+                    End If
+                    Dim txt As ParagraphText = New ParagraphText(strBuf)
+                    m_Rp.Content.Add(txt)
                     WriteFlag = True
-                    mtTxtCtrl.RP = -1
+                End If
+
+                If mtTxtCtrl.bUnderln Then
+                    If IsNothing(m_Rp) Then
+                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
+                    End If
+                    Dim txt As ParagraphText = New ParagraphText(strBuf, IIf(mtTxtCtrl.bSuper, TextPositionEnum.Superscript, IIf(mtTxtCtrl.bSub, TextPositionEnum.Subscript, TextPositionEnum.Normal)))
+                    txt.Style.FontUnderline = True
+                    m_Rp.Content.Add(txt)
+                    WriteFlag = True
+                    'アンダーライン問題
+                    mdlDefines.mtTxtCtrl.RP = -1
+                End If
+
+                If mtTxtCtrl.bSuper And Not WriteFlag Then
+                    If IsNothing(m_Rp) Then
+                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
+                    End If
+                    m_Rp.Content.Add(New ParagraphText(strBuf, TextPositionEnum.Superscript))
+                    WriteFlag = True
+                    mdlDefines.mtTxtCtrl.RP = -1
+
+                End If
+
+                If mtTxtCtrl.bSub And Not WriteFlag Then
+                    If IsNothing(m_Rp) Then
+                        NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
+                    End If
+                    m_Rp.Content.Add(New ParagraphText(strBuf, TextPositionEnum.Subscript))
+                    WriteFlag = True
+                    mdlDefines.mtTxtCtrl.RP = -1
+
                 End If
 
                 ' Plain text is written only when no style branch above has already written
@@ -3183,6 +3186,12 @@ Partial Module Module1
                     End If
 
                     m_Rp.Content.Add(New ParagraphText(strBuf, TextPositionEnum.Normal))
+                    mtTxtCtrl.RP = -1
+                End If
+
+                If mtTxtCtrl.SingleAlignEvent <> 0 Then
+                    ConFlush(mdlMain.frmPreview.c1PrintDocument1)
+                    NewBlockStart(mdlMain.frmPreview.c1PrintDocument1)
                     mtTxtCtrl.RP = -1
                 End If
             End If
@@ -3657,6 +3666,9 @@ Partial Module Module1
                 If pos_e >= 0 Then
                     cnt = cnt + pos_e - TargetPoint - CutStrS.Length
                     Point_S = pos_e + CutStrS.Length + 1
+                Else
+                    strBuilder.Append(CtrlMoji.Substring(TargetPoint))
+                    Exit While
                 End If
 
             Else

@@ -52,7 +52,7 @@ Module VerCheck
         If System.IO.File.Exists(strChk) Then
             ' The arguments are not quoted, so an app name containing a space reaches the checker
             ' as two arguments.
-            System.Diagnostics.Process.Start(strChk, strAry)
+            cAns = System.Diagnostics.Process.Start(strChk, strAry).Id
         End If
 
         RunVerCheck = CBool(IIf(cAns <> &H0, True, False))

@@ -93,7 +93,7 @@ Module mdlMain
                     End If
                 Next
                 If bAlpha = False Then
-                    strCheck = strCheck.Substring(0, strCheck.Length - 1)
+                    strCheck = strCheck.Substring(1)
                 End If
                 ChkWordInst = File.Exists(strCheck)
                 If ChkWordInst = True Then
@@ -548,6 +548,7 @@ L0:
         On Error GoTo 0
         Return 0
 L0:
+        FileClose(FreeNumLoad)
         FileClose(FreeNumSave)
         frmWait.Close()
         Return 1
@@ -571,11 +572,12 @@ L0:
         ' The encoded image is written to ImgTmp.$$_ in the print folder and read back line by
         ' line.
         strEnc = g_strPrnFilePath + "\ImgTmp.$$_"
-        If File.Exists(strEnc) = False Then
+        If File.Exists(strEnc) = True Then
             File.Delete(strEnc)
         End If
 
         strLineBuf.Clear()
+        nLineCnt = 0
         If File.Exists(strImgFile) = True Then
             ImportLib.EncodeFile(strImgFile, strEnc)
             If File.Exists(strEnc) = True Then
@@ -669,6 +671,7 @@ L0:
                         S = """"
                     Else
                         S = ","
+                        E = strWk
                     End If
                 End If
             Else

@@ -82,7 +82,7 @@ Module mdlTools
         Dim ch As String
         Dim nPnt As Integer
         Dim nLen As Integer
-        ch = strBuf.Substring(nBufPnt - 1, 1)
+        ch = Mid(strBuf, nBufPnt, 1)
         If ch = ">" Or ch = "," Then
             StrIncPre(strBuf, nBufPnt)
         End If
@@ -90,7 +90,7 @@ Module mdlTools
         nPnt = nBufPnt
         nLen = 0
         Do
-            ch = strBuf.Substring(nBufPnt - 1, 1)
+            ch = Mid(strBuf, nBufPnt, 1)
             If ch = ">" Or ch = "" Or ch = "," Then
                 Exit Do
             ElseIf ch = "=" Or IsWhite(ch) Then
@@ -120,7 +120,7 @@ Module mdlTools
         Dim sKey As String
         nLen = Len(strBuf)
         nLeng = 0
-        s = strBuf.Substring(nBufPnt - 1, 1)
+        s = Mid(strBuf, nBufPnt, 1)
         Do While (IsWhite(s))
             s = StrIncPre(strBuf, nBufPnt)
         Loop
@@ -141,7 +141,7 @@ Module mdlTools
             End If
             nPnt = nBufPnt
             Do
-                s = strBuf.Substring(nBufPnt - 1, 1)
+                s = Mid(strBuf, nBufPnt, 1)
                 ' A value whose closing quote is never found gives "".
                 If s = "" Then
                     If sKey = "" Then
@@ -195,7 +195,7 @@ Module mdlTools
     Public Function IsAlpha(ByVal ch As String) As Boolean
         Dim lch As Short
         lch = Asc(ch)
-        IsAlpha = (Asc("A") <= lch And lch <= Asc("z"))
+        IsAlpha = (Asc("A") <= lch And lch <= Asc("Z")) Or (Asc("a") <= lch And lch <= Asc("z"))
     End Function
     '　　関数名：StrRtrCode
     '    機能　：RTFに対応した形式に変換する
@@ -226,7 +226,7 @@ Module mdlTools
 
     Public Function StrDecPre(ByRef strBuf As String, ByRef npnt As Integer) As String
         npnt = npnt - 1
-        If npnt >= 0 Then
+        If npnt > 0 Then
             StrDecPre = strBuf.Substring(npnt - 1, 1)
         Else
             StrDecPre = ""
@@ -237,7 +237,7 @@ Module mdlTools
     ''' Post-decrement: returns the character at the current position, then steps back.
     ''' </summary>
     Public Function StrDecPost(ByRef strBuf As String, ByRef npnt As Integer) As String
-        If npnt >= 0 Then
+        If npnt > 0 Then
             StrDecPost = strBuf.Substring(npnt - 1, 1)
         Else
             StrDecPost = ""
@@ -246,11 +246,11 @@ Module mdlTools
     End Function
 
     ''' <summary>
-    ''' Pre-increment: advances first, then returns the character at the new position.
+    ''' Pre-increment: advances first, then returns the character at the new position ("" past the end).
     ''' </summary>
     Public Function StrIncPre(ByRef strBuf As String, ByRef npnt As Integer) As String
         npnt = npnt + 1
-        StrIncPre = strBuf.Substring(npnt - 1, 1)
+        StrIncPre = Mid(strBuf, npnt, 1)
     End Function
 
     Public Function GetToken(ByRef strBuf As String, ByRef nBufPnt As Integer, ByRef nEndTag As Short, ByRef nLastBufPnt As Integer, ByRef strTokenVal As String) As Short
@@ -260,7 +260,7 @@ Module mdlTools
 
         ' Saved so that UnGetToken can undo this one call; only a single level of undo is kept.
         nLastBufPnt = nBufPnt
-        s = strBuf.Substring(nBufPnt - 1, 1)
+        s = Mid(strBuf, nBufPnt, 1)
         strTokenVal = s
         If s = "<" Then
             n = RecogniseTag(strBuf, nBufPnt, nEndTag, nLen)
@@ -295,7 +295,7 @@ Module mdlTools
     ''' </summary>
     Public Sub SwallowAttributes(ByVal strBuf As String, ByRef nBufPnt As Integer)
         Dim ch As String
-        ch = strBuf.Substring(nBufPnt - 1, 1)
+        ch = Mid(strBuf, nBufPnt, 1)
         Do While (Not (ch = Nothing) And Not (ch = ">"))
             ch = StrIncPre(strBuf, nBufPnt)
         Loop
@@ -424,10 +424,10 @@ Module mdlTools
     End Function
 
     ''' <summary>
-    ''' Post-increment: returns the current character, then advances.
+    ''' Post-increment: returns the current character ("" past the end), then advances.
     ''' </summary>
     Public Function StrIncPost(ByRef strBuf As String, ByRef npnt As Integer) As String
-        StrIncPost = strBuf.Substring(npnt - 1, 1)
+        StrIncPost = Mid(strBuf, npnt, 1)
         npnt = npnt + 1
     End Function
 
@@ -501,6 +501,9 @@ Module mdlTools
         ' apart from a "less than" result, and the comparison is case-sensitive under the current
         ' culture.
         If ss1.Length < ss2.Length Then
+            Return -1
+        End If
+        If ss1.Length < (startindex + ss2.Length) Then
             Return -1
         End If
 
