@@ -42,6 +42,8 @@ Public Class PackedPrnTests
         Assert.Equal(0, DocumentOpen(prn, False))
 
         Assert.Equal("後の行<BR>", mtTxtCtrl.buf(2))
+        ' 無かった図は無いまま (空のファイルにすると、レイアウトで読めずに落ちる)
+        Assert.False(File.Exists(Path.Combine(g_strPrnFilePath, "none.png")))
         AppExit()
     End Sub
 

@@ -401,10 +401,11 @@ Module mdlMain
             stBuff = tPath + strImgName
 
             ' デコード
-            If IsInsideFolder(tPath, stBuff) Then
+            If nLines > 0 AndAlso IsInsideFolder(tPath, stBuff) Then
                 ' Reached only when tPath plus the stored name resolves to a path strictly inside
                 ' tPath. Names that lead elsewhere, such as ones with ".." or a rooted path, are
-                ' not decoded.
+                ' not decoded, nor is a picture that was missing when the file was saved (no
+                ' lines).
                 ImportLib.DecodeFile(stImgFFn, stBuff)
             End If
 
