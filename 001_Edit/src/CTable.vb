@@ -321,11 +321,11 @@ Stat0:
 				StrIncPre(m_strBuf, m_nBufPnt)
 				Call ParseColWidthAttr(Width, scol, ecol)
 				' A reversed range is accepted by swapping. Example: scol=4, ecol=2 sets columns 2
-				' to 4.
+				' to 4. Columns outside the table are ignored.
 				If scol > ecol Then
 					Call Swap(scol, ecol)
 				End If
-				For i = scol To ecol
+				For i = maxi(scol, 0) To mini(ecol, m_nCols - 1)
 					m_fCellWid(i) = Width
 				Next 
 			Case 72
@@ -396,9 +396,17 @@ Stat1:
 		m_nLrows = maxi(m_nRows - m_nHrows - m_nFrows, 0)
 		
 		' When header and footer spans together exceed the declared row count, Rows grows to their
-		' sum and Lrows is 0.
+		' sum and Lrows is 0. The added rows get empty cells: ReDim Preserve cannot add rows (the
+		' first dimension), so the cells move to a larger grid.
 		If m_nRows < m_nHrows + m_nFrows + m_nLrows Then
 			m_nRows = m_nHrows + m_nFrows + m_nLrows
+			Dim pCell(m_nRows - 1, m_nCols - 1) As CTableCell
+			For wRow = 0 To m_nRows - 1
+				For wCol = 0 To m_nCols - 1
+					If wRow <= UBound(m_pCell, 1) Then pCell(wRow, wCol) = m_pCell(wRow, wCol) Else pCell(wRow, wCol) = New CTableCell
+				Next
+			Next
+			m_pCell = pCell
 		End If
 		
 		' Preserve keeps the heights already set when the row count has grown.

@@ -33,7 +33,8 @@ Friend Class frmColWid
     End Sub
 
     Private Sub CmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdOk.Click
-        m_nColWid = CInt(txtWid.Text)
+        ' An empty box or a number too large for an Integer is not taken, and the dialog stays open.
+        If Not Integer.TryParse(txtWid.Text, m_nColWid) Then Exit Sub
         m_nEndState = 1
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub

@@ -278,6 +278,10 @@ Public Class frmEdit
 					Exit While
 				End If
 				nEnd = strSrc.IndexOf(">", nStart + 1 - 1) + 1
+				' A tag not yet closed (e.g. while typing) names no file, and no tag follows it.
+				If nEnd <= 0 Then
+					Exit While
+				End If
 				strTmp = strSrc.Substring(nStart - 1, nEnd - nStart + 1)
 				strFile = GetImgFileName(strTmp)
 
@@ -303,6 +307,7 @@ Public Class frmEdit
 				Next
 			End If
 		End With
+		m_nImgCnt = m_ImgList.Count
 		StrechImage()
 	End Sub
 
@@ -401,7 +406,7 @@ Public Class frmEdit
 
 		sss = System.IO.Path.GetPathRoot(g_strPrnFilePath)
 		savedir = CurDir(sss.Substring(0, 1))
-		System.IO.Directory.Move(savedir, g_strPrnFilePath)
+		ChDir(g_strPrnFilePath)
 
 		With vsfGrap
 			cw = .Cols(0).Width
@@ -430,7 +435,7 @@ Public Class frmEdit
 			End With
 		Next
 
-		System.IO.Directory.Move(g_strPrnFilePath, savedir)
+		ChDir(savedir)
 	End Sub
 
 	'エディットツールを更新する
@@ -1104,6 +1109,7 @@ Public Class frmEdit
 			dlgRes = .ShowDialog
 			strOname = .FileName
 			If dlgRes = Windows.Forms.DialogResult.Cancel Then
+				vImg.Dispose()
 				Exit Sub
 			End If
 
@@ -1139,6 +1145,7 @@ Public Class frmEdit
 			End If
 
 		End With
+		vImg.Dispose()
 	End Sub
 
 	Private Sub tvOutline_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvOutline.NodeMouseClick

@@ -95,8 +95,8 @@ Friend Class frmFind
 				'２発目移行
 				'選択文字の末尾から検索を行います。
 				Dim findText As ImportLib.FINDTEXT
-				' Begins one character after the end of the previous selection.
-				findText.chrg.cpMin = chrg.cpMax + 1
+				' Begins at the end of the previous selection, so a match right after it is found too.
+				findText.chrg.cpMin = chrg.cpMax
 				findText.strText = cmbText.Text
 				'文字列の検索
 				'次のカーソル位置を取得します

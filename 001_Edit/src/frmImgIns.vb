@@ -57,12 +57,16 @@ Friend Class frmImgIns
     Private Sub SetImagePreview()
 
         Dim strImgFile As String
+        Dim imgOld As Image
 
         strImgFile = Me.txtImgFileName.Text
-        ' A file that cannot be loaded is ignored, and the previous preview stays.
+        ' A file that cannot be loaded is ignored, and the previous preview stays. A new preview
+        ' replaces it, and the old image is disposed.
         On Error Resume Next
         If File.Exists(strImgFile) Then
+            imgOld = Me.imgPreview.Image
             Me.imgPreview.Image = Image.FromFile(strImgFile)
+            If imgOld IsNot Nothing AndAlso imgOld IsNot Me.imgPreview.Image Then imgOld.Dispose()
         End If
         On Error GoTo 0
     End Sub
@@ -98,6 +102,7 @@ Friend Class frmImgIns
         Dim nIdx As Integer
         Dim strName As String
         Dim strImgFile As String
+        Dim imgOld As Image
         strImgFile = Me.txtImgFileName.Text
         If Not File.Exists(strImgFile) Then
             MessageBox.Show("ファイル名が無効です。", "図の挿入", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -105,8 +110,10 @@ Friend Class frmImgIns
         End If
 
         Err.Clear()
+        imgOld = Me.imgPreview.Image
         Try
             Me.imgPreview.Image = Image.FromFile(strImgFile)
+            If imgOld IsNot Nothing Then imgOld.Dispose()
         Catch ex As OutOfMemoryException
             MessageBox.Show("無効なファイルです。", "図の挿入", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
@@ -134,7 +141,8 @@ Friend Class frmImgIns
     End Sub
 
     Private Sub cmdRef_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRef.Click
-        Dim strBuf As String = ""
+        ' Cancel in the dialog keeps the name already in the box.
+        Dim strBuf As String = Me.txtImgFileName.Text
         With Me.cdlImg
             .Title = "図形ファイルを選択"
             .DereferenceLinks = False
@@ -150,8 +158,7 @@ Friend Class frmImgIns
             .FileName = ""
             On Error Resume Next
             Err.Clear()
-            .ShowDialog()
-            strBuf = .FileName
+            If .ShowDialog() = DialogResult.OK Then strBuf = .FileName
             .Dispose()
         End With
         Me.txtImgFileName.Text = strBuf

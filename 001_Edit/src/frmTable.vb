@@ -96,7 +96,7 @@ Public Class frmTable
             Case ENUM_CELLALIGN.CELLALIGN_CENTER_MIDDLE
                 ConvAlign = 4
             Case ENUM_CELLALIGN.CELLALIGN_CENTER_BOTTOM
-                ConvAlign = 11
+                ConvAlign = 5
             Case ENUM_CELLALIGN.CELLALIGN_RIGHT_TOP
                 ConvAlign = 6
             Case ENUM_CELLALIGN.CELLALIGN_RIGHT_MIDDLE
@@ -1156,7 +1156,7 @@ Public Class frmTable
         For nRow = nStartRow To nEndRow
 
             ' If the last selected column itself starts a merge, the columns it covers are marked
-            ' as covered too.
+            ' as covered too, and the new merge spans them.
             nFcol = nEndCol
             With m_pCell(nStart + nRow, nEndCol)
                 If (.MeargeCols > 0) Then
@@ -1164,12 +1164,13 @@ Public Class frmTable
                 End If
             End With
 
+            ' The grid's merged range is keyed by the start cell, as in SetTableData and SetCellMergeFree.
             With pGrid
-                cellRange = .GetCellRange(nRow, nCol2)
+                cellRange = .GetCellRange(nRow, nStartCol)
                 .MergedRanges.Add(cellRange)
             End With
 
-            m_pCell(nStart + nRow, nStartCol).MeargeCols = nEndCol - nStartCol
+            m_pCell(nStart + nRow, nStartCol).MeargeCols = nFcol - nStartCol
             For nCol2 = nStartCol + 1 To nFcol
                 m_pCell(nStart + nRow, nCol2).MeargeCols = -1
                 ' Covered cells get the start cell's text so the merged range shows one value.
@@ -1254,12 +1255,13 @@ Public Class frmTable
                         With pGrid
                             cellRange = .GetCellRange(nRow, nCol)
                             nMerge = .MergedRanges.IndexOf(cellRange)
-                            If (nMerge > 0) Then
+                            If (nMerge >= 0) Then
                                 .MergedRanges.RemoveAt(nMerge)
                             End If
                         End With
                     End If
-                    nCol = nColTmp
+                    ' The walk goes on after the columns this merge covered.
+                    nCol = nCol + nCnt + 1
                 Else
                     nCol = nCol + 1
                 End If
@@ -1616,17 +1618,10 @@ Public Class frmTable
             Case TABLEPARTS.tpOutFotter
                 nAlign = ConvAlign2(m_pOutF(nRow).Align)
         End Select
-        If (nAlign = 0) Then
-            CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = True
-        ElseIf (nAlign = 1) Then
-            CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = True
-        ElseIf (nAlign = 2) Then
-            CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = True
-        Else
-            CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = False
-            CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = False
-            CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = False
-        End If
+        ' Only the matching button stays checked.
+        CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = (nAlign = 0)
+        CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = (nAlign = 1)
+        CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = (nAlign = 2)
 
     End Sub
     ''' <summary>
