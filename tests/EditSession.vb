@@ -21,10 +21,14 @@ Friend Module EditSession
 
     ''' <summary>
     ''' プレビューの 編集 を押し、プログラムと同じく ShowDialog で開いた frmEdit で body をする。まだ開いて
-    ''' いれば 編集終了 で閉じ、変更の問いに answer (body が失敗した時は いいえ)。body の失敗はその後で投げる。
+    ''' いれば 編集終了 で閉じ、変更の問いに answer (body が失敗した時は いいえ)。body の失敗と、画面の
+    ''' 処理 (ボタンのクリックなど) で起きた例外はその後で投げる。
     ''' </summary>
     Friend Sub EditInPreview(ByVal pv As Preview, ByVal body As Action(Of frmEdit), Optional ByVal answer As String = "No")
         Dim failure As Exception = Nothing
+        ' 処理されない例外は Mono ではメッセージループを終わらせ、テストが止まったままになる
+        Dim onError As New Threading.ThreadExceptionEventHandler(Sub(s, e) If failure Is Nothing Then failure = e.Exception)
+        AddHandler Application.ThreadException, onError
         Using d As New UiDriver(Function(f)
                                     If Not TypeOf f Is frmEdit Then Return False
                                     f.BeginInvoke(New Action(Sub()
@@ -45,6 +49,7 @@ Friend Module EditSession
                                 End Function)
             pv.cmdEdit.PerformClick()
         End Using
+        RemoveHandler Application.ThreadException, onError
         If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 

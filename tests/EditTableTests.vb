@@ -53,13 +53,18 @@ Public Class EditTableTests
                      InsertTable(fn, Sub(t)
                                          Pick(t.vsfHeader, 0, 0) : Type(t.vsfHeader, "品名") : t.tRIGHT.PerformClick()
                                          Pick(t.vsfLoop, 1, 0) : t.ROWDEL.PerformClick()
+                                         Pick(t.vsfLoop, 0, 1, 0, 2) : t.MERGE.PerformClick()
+                                         Pick(t.vsfLoop, 0, 1) : t.マージ解除.PerformClick()
+                                         seen.Add(t.vsfLoop.MergedRanges.Count)         ' 解除した結合はグリッドにも残らない
                                          Pick(t.vsfLoop, 0, 0, 0, 1) : t.MERGE.PerformClick()
                                          Pick(t.vsfLoop, 0, 0, 0, 2) : t.枠なし.PerformClick()
                                          Pick(t.vsfHeader, 0, 2) : t.COLINS.PerformClick()
+                                         Dim widths As New Queue(Of String)({"", "99999999999", "25"})     ' 空と大きすぎる数は受け付けず、開いたまま
                                          Using w As New UiDriver(Function(g)
                                                                      If Not TypeOf g Is frmColWid Then Return False
-                                                                     CType(g, frmColWid).txtWid.Text = "25"
-                                                                     Return UiDriver.Click(g, "O K")
+                                                                     CType(g, frmColWid).txtWid.Text = widths.Dequeue()
+                                                                     UiDriver.PressAt(CType(g, frmColWid).CmdOk.PointToScreen(New Point(10, 3)))   ' マウスで、ボタンの上端を (Mono では窓の下が切れて見える)
+                                                                     Return widths.Count = 0
                                                                  End Function)
                                              Pick(t.vsfLoop, 0, 3) : t.列幅.PerformClick()
                                          End Using
@@ -67,7 +72,7 @@ Public Class EditTableTests
                                      End Sub)
                      code = TextOf(fn)
                  End Sub)
-        Assert.Equal({"品名", 1, 4}, seen)
+        Assert.Equal({0, "品名", 1, 4}, seen)
         Assert.StartsWith("abc|<TABLE ROW=2, COL=4>|  <COLWIDTH=10, SCOL=0, ECOL=2>|  <COLWIDTH=25, SCOL=3, ECOL=3>|  <HEADER>|", code)
         For Each line In {"<TD=品名, ROW=0, SCOL=0, ECOL=0, ALIGN=RIGHT>", "<TL=0, SROW=1, SCOL=0, EROW=1, ECOL=3>", "<TD=, ROW=1, SCOL=0, ECOL=1, ALIGN=CENTER>"}
             Assert.Contains("|    " & line & "|", code)
@@ -98,6 +103,49 @@ Public Class EditTableTests
                  End Sub)
         Assert.Contains("|  <LOOP>|", codes(0))
         Assert.Equal(codes(0).Replace("|  </HEADER>|", "|    <TD=数量, ROW=0, SCOL=0, ECOL=0, ALIGN=CENTER>|  </HEADER>|"), codes(2))
+    End Sub
+
+    ''' <summary>
+    ''' 既存の表の結合: 選択の最後の列から始まる結合は新しい結合に入り、解除は選択の前から始まる結合に触れない。
+    ''' </summary>
+    <Fact>
+    Public Sub ExistingTable_MergeTakesInAMergeItEndsOn_UnmergeLeavesTheMergeBeforeTheSelection()
+        Dim table = {"<TABLE ROW=2, COL=4>", "  <COLWIDTH=10, SCOL=0, ECOL=3>", "  <LOOP>", "    <TL=0, SROW=0, SCOL=0, EROW=1, ECOL=3>",
+                     "    <TD=a, ROW=0, SCOL=0, ECOL=1, ALIGN=LEFT>", "    <TD=b, ROW=0, SCOL=2, ECOL=3, ALIGN=LEFT>",
+                     "    <TD=, ROW=1, SCOL=2, ECOL=3, ALIGN=CENTER>", "  </LOOP>", "</TABLE>"}
+        Dim code As String = ""
+        EditFile(NewFolder(), {"abc"}.Concat(table).Concat({"def"}).ToArray(),
+                 Sub(fn)
+                     Sel(fn, 10, 0)
+                     InsertTable(fn, Sub(t)
+                                         Pick(t.vsfLoop, 0, 2, 0, 3) : t.マージ解除.PerformClick()
+                                         Pick(t.vsfLoop, 1, 1, 1, 2) : t.MERGE.PerformClick()
+                                     End Sub)
+                     code = TextOf(fn)
+                 End Sub)
+        Assert.Equal(("abc|" & String.Join("|", table) & "|def|").Replace("<TD=b, ROW=0, SCOL=2, ECOL=3,", "<TD=b, ROW=0, SCOL=2, ECOL=2,").Replace(
+                     "<TD=, ROW=1, SCOL=2, ECOL=3,", "<TD=, ROW=1, SCOL=1, ECOL=3,"), code)
+    End Sub
+
+    ''' <summary>
+    ''' 既存の表で、列幅の ECOL が列数を越え、ヘッダーとフッターの罫線の行が宣言の行数を越えても、表の編集が開き、
+    ''' 増えた行を持つ表として書き戻す。
+    ''' </summary>
+    <Fact>
+    Public Sub ExistingTable_WithTagsPastItsSize_OpensAndIsWrittenBack()
+        Dim table = {"<TABLE ROW=2, COL=2>", "  <COLWIDTH=20, SCOL=0, ECOL=2>", "  <HEADER>", "    <TL=11, SROW=0, SCOL=0, EROW=1, ECOL=1>",
+                     "  </HEADER>", "  <FOTTER>", "    <TL=11, SROW=2, SCOL=0, EROW=2, ECOL=1>", "  </FOTTER>", "</TABLE>"}
+        Dim rows As New List(Of Integer)
+        Dim code As String = ""
+        EditFile(NewFolder(), {"abc"}.Concat(table).Concat({"def"}).ToArray(),
+                 Sub(fn)
+                     Sel(fn, 10, 0)
+                     InsertTable(fn, Sub(t) rows.AddRange({t.vsfHeader.Rows.Count, t.vsfLoop.Rows.Count, t.vsfFotter.Rows.Count}))
+                     code = TextOf(fn)
+                 End Sub)
+        Assert.Equal({2, 0, 1}, rows)
+        Assert.StartsWith("abc|<TABLE ROW=3, COL=2>|  <COLWIDTH=20, SCOL=0, ECOL=1>|  <HEADER>|", code)
+        Assert.Contains("|  <FOTTER>|", code)
     End Sub
 
     ''' <summary>既存の表: 何も変えなければそのまま戻り、結合は ECOL で書かれ、編集終了で いいえ なら元のまま。</summary>

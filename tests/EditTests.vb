@@ -101,6 +101,22 @@ Public Class EditTests
                  End Sub)
     End Sub
 
+    ''' <summary>図の一覧: 縮小図はセルの幅に合わせる。閉じていない &lt;IMG タグ (打ち込み中) が有っても 更新 できる。</summary>
+    <Fact>
+    Public Sub PictureList_FitsThumbnailsToTheCell_AndRefreshesWithAnUnclosedTag()
+        Dim dir As String = NewFolder()
+        WritePicture(dir, "p.png", Color.Green)
+        EditFile(dir, {"<IMG SRC=""p.png"" SIZE=50% ALIGN=CENTER>", "abc"},
+                 Sub(fn)
+                     Dim thumb As Image = CType(Member(CType(Member(fn.vsfGrap, "m_Cells"), IDictionary)(New Point(0, 0)), "Image"), Image)
+                     Assert.Equal(fn.vsfGrap.Cols(0).Width, thumb.Width)      ' 24 x 16 の図
+                     Sel(fn, fn.rtbEdit.TextLength, 0)
+                     fn.rtbEdit.SelectedText = "<IMG SRC=""p.png"""
+                     UiDriver.Press(fn.RENEWAL)
+                     Assert.Equal({"p.png"}, CType(Member(fn, "m_ImgList"), List(Of String)))
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub InsertPicture_CopiesItIntoThePrintFolderAndInsertsItsTag()
         Dim src As String = NewFolder()
@@ -138,13 +154,13 @@ Public Class EditTests
     Public Sub Find_SelectsEachMatch_ThenSaysItReachedTheEnd()
         Dim found As New List(Of String)
         Dim msgs As New List(Of String)
-        EditFile(NewFolder(), {"abc Key", "key def"},
+        EditFile(NewFolder(), {"abc Keykey", "key def"},
                  Sub(fn)
                      Using d As New UiDriver(Function(f)
                                                  If Not TypeOf f Is frmFind Then Return False
                                                  CType(f, frmFind).cmbText.Text = "key"
                                                  Using m As New UiDriver(Function(g) UiDriver.Click(g, "OK"))
-                                                     For i As Integer = 1 To 3
+                                                     For i As Integer = 1 To 4
                                                          UiDriver.Click(f, "次を検索")
                                                          found.Add(fn.rtbEdit.SelectionStart & ":" & fn.rtbEdit.SelectedText)
                                                      Next
@@ -155,8 +171,8 @@ Public Class EditTests
                          UiDriver.Press(Tool(fn).cmdFind)
                      End Using
                  End Sub)
-        ' 3 回目は見つからず、選択は前に見つけた所の始まりに戻る
-        Assert.Equal({"4:Key", "9:key", "9:"}, found)
+        ' すぐ後に続く一致も見つける。4 回目は見つからず、選択は前に見つけた所の始まりに戻る
+        Assert.Equal({"4:Key", "7:key", "12:key", "12:"}, found)
         Assert.Contains("最後まで検索しました。", msgs.Single())
     End Sub
 
@@ -174,7 +190,9 @@ Public Class EditTests
                          End Using
                          Assert.Equal(answer = "Cancel", fn.Visible)
                          If answer = "Cancel" Then
-                             UiDriver.PressAt(fn.rtbEdit.PointToScreen(New Point(5, 5)))    ' パレットの外
+                             Dim p As Point = fn.rtbEdit.PointToScreen(New Point(5, 5))
+                             If Tool(fn).Bounds.Contains(p) Then p.X = Tool(fn).Right + 5      ' パレットの外 (窓が右下にずれて出た時)
+                             UiDriver.PressAt(p)
                              Assert.True(fn.rtbEdit.Focused, "本文をクリックすればキーボードは本文へ")
                          End If
                          Assert.Equal(If(answer = "Yes", 1, 0), fn.EndState)
