@@ -1619,9 +1619,20 @@ Public Class frmTable
                 nAlign = ConvAlign2(m_pOutF(nRow).Align)
         End Select
         ' Only the matching button stays checked.
-        CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = (nAlign = 0)
-        CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = (nAlign = 1)
-        CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = (nAlign = 2)
+        CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = False
+        CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = False
+        CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = False
+        If (nAlign = 0) Then
+            CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = True
+        ElseIf (nAlign = 1) Then
+            CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = True
+        ElseIf (nAlign = 2) Then
+            CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = True
+        Else
+            CType(tbTable.Items(TB_Ali_Name_L), ToolStripButton).Checked = False
+            CType(tbTable.Items(TB_Ali_Name_C), ToolStripButton).Checked = False
+            CType(tbTable.Items(TB_Ali_Name_R), ToolStripButton).Checked = False
+        End If
 
     End Sub
     ''' <summary>
@@ -1935,6 +1946,7 @@ Public Class frmTable
     Private Sub vsfFotter_OwnerDrawCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles vsfFotter.OwnerDrawCell
         ' Row and Col are grid-local; DrawCell maps them to the section.
         Call DrawCell("FOTTER", e.Graphics.GetHdc, e.Row, e.Col, e.Bounds.Left, e.Bounds.Top, e.Bounds.Right, e.Bounds.Bottom)
+        e.Graphics.ReleaseHdc()
     End Sub
     Private Sub vsfFotter_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsfFotter.Enter
         m_nFocusParts = TABLEPARTS.tpFotter
@@ -1953,6 +1965,7 @@ Public Class frmTable
     End Sub
     Private Sub vsfHeader_OwnerDrawCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles vsfHeader.OwnerDrawCell
         Call DrawCell("HEADER", e.Graphics.GetHdc, e.Row, e.Col, e.Bounds.Left, e.Bounds.Top, e.Bounds.Right, e.Bounds.Bottom)
+        e.Graphics.ReleaseHdc()
     End Sub
     Private Sub vsfHeader_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsfHeader.Enter
         m_nFocusParts = TABLEPARTS.tpHeader
@@ -1971,6 +1984,7 @@ Public Class frmTable
     End Sub
     Private Sub vsfLoop_OwnerDrawCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles vsfLoop.OwnerDrawCell
         Call DrawCell("LOOP", e.Graphics.GetHdc, e.Row, e.Col, e.Bounds.Left, e.Bounds.Top, e.Bounds.Right, e.Bounds.Bottom)
+        e.Graphics.ReleaseHdc()
     End Sub
     Private Sub vsfLoop_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsfLoop.Enter
         m_nFocusParts = TABLEPARTS.tpLoop
@@ -1989,6 +2003,7 @@ Public Class frmTable
     End Sub
     Private Sub vsfOutFotter_OwnerDrawCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles vsfOutFotter.OwnerDrawCell
         Call DrawCell("OUTFOTTER", e.Graphics.GetHdc, e.Row, e.Col, e.Bounds.Left, e.Bounds.Top, e.Bounds.Right, e.Bounds.Bottom)
+        e.Graphics.ReleaseHdc()
     End Sub
     Private Sub vsfOutFotter_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsfOutFotter.Enter
         m_nFocusParts = TABLEPARTS.tpOutFotter
@@ -2007,6 +2022,7 @@ Public Class frmTable
     End Sub
     Private Sub vsfOutHeader_OwnerDrawCell(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.OwnerDrawCellEventArgs) Handles vsfOutHeader.OwnerDrawCell
         Call DrawCell("OUTHEADER", e.Graphics.GetHdc, e.Row, e.Col, e.Bounds.Left, e.Bounds.Top, e.Bounds.Right, e.Bounds.Bottom)
+        e.Graphics.ReleaseHdc()
     End Sub
     Private Sub vsfOutHeader_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsfOutHeader.Enter
         m_nFocusParts = TABLEPARTS.tpOutHeader

@@ -29,11 +29,6 @@ Partial Public Module ImportLib
         For Each n As Integer In New List(Of Integer)(m_GdiDCs.Keys)
             If tbl(n) IsNot m_GdiDCs(n).g Then m_GdiDCs.Remove(n)
         Next
-        ' 呼び出し側の GetHdc で Graphics は塞がっている (そのままでは描けない) ので開ける
-        Try
-            g.ReleaseHdc()
-        Catch ex As Exception
-        End Try
         dc = New GdiDC With {.g = g}
         m_GdiDCs(hDC) = dc
         Return dc
@@ -70,7 +65,11 @@ Partial Public Module ImportLib
         Dim pn As Pen = Nothing
         If dc Is Nothing Then Return 0
         If Not m_GdiPens.TryGetValue(dc.hPen, pn) Then pn = Pens.Black
+        ' 呼び出し側の GetHdc で Graphics は塞がっている (そのままでは描けない) ので、描く間だけ開け、
+        ' GetHdc したままに戻す (Windows と同じく、呼び出し側が ReleaseHdc する)
+        dc.g.ReleaseHdc()
         dc.g.DrawLine(pn, dc.pt.X, dc.pt.Y, x, y)
+        dc.g.GetHdc()
         dc.pt = New Point(x, y)
         Return 1
     End Function
