@@ -24,15 +24,17 @@ Public Class EditTests
                  End Sub)
     End Sub
 
-    ''' <summary>見出しの上に行が入っても、ツリーのノードはその見出しの行へ行く (RowChangeCheck)。</summary>
+    ''' <summary>見出しの上に行が入っても、ツリーのノードはその見出しの行へ行く (RowChangeCheck)。子の見出しも。</summary>
     <Fact>
     Public Sub InsertedLinesAboveAHeading_KeepItsNodeOnIt()
-        EditFile(NewFolder(), {"本文", "<OUTLINE SEC=1>概要</OUTLINE>"},
+        EditFile(NewFolder(), {"本文", "<OUTLINE SEC=1>概要</OUTLINE>", "<OUTLINE SEC=2>詳細</OUTLINE>"},
                  Sub(fn)
                      Sel(fn, 1, 0)
                      UiDriver.Press(Tool(fn).cmdRp)             ' "<RP>" の行が見出しの上に入る
                      ClickNode(fn, fn.tvOutline.Nodes(0))
                      Assert.Equal(fn.rtbEdit.Text.IndexOf("<OUTLINE"), fn.rtbEdit.SelectionStart)
+                     ClickNode(fn, fn.tvOutline.Nodes(0).Nodes(0))
+                     Assert.Equal(fn.rtbEdit.Text.IndexOf("<OUTLINE SEC=2"), fn.rtbEdit.SelectionStart)
                  End Sub)
     End Sub
 

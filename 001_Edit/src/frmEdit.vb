@@ -342,19 +342,24 @@ Public Class frmEdit
 		End If
 
 		With tvOutline
-			For i = 0 To .Nodes.Count - 1
-				tn = .Nodes(i)
+			' 子の見出しのノードも順に並べて見る
+			Dim tns As New List(Of TreeNode)(.Nodes.Cast(Of TreeNode)())
+			i = 0
+			Do While i < tns.Count
+				tn = tns(i)
+				tns.AddRange(tn.Nodes.Cast(Of TreeNode)())
 				wstr = tn.Name
 				r = wstr.IndexOf("|", 0) + 1
-				' Every top-level node Name must start with an integer line index followed by "|",
-				' or Parse throws; child nodes are not walked.
+				' Every node Name must start with an integer line index followed by "|", or Parse
+				' throws.
 				nNo2 = Integer.Parse(wstr.Substring(0, r - 1))
 				If nNo2 >= nLine(0) Then
 					nNo2 = nNo2 + (nRc - m_nLineCount)
 					wstr = Trim(CStr(nNo2)) + "|" + Mid(wstr, InStr(1, wstr, "|", vbBinaryCompare) + 1)
 					tn.Name = wstr
 				End If
-			Next
+				i = i + 1
+			Loop
 		End With
 		m_nLineCount = nRc
 	End Sub
