@@ -367,35 +367,35 @@ Public Class mdlTools
       If ch = "c" Then
         ' Strnicmp compares the whole name here, since nLen equals its length. Matching ignores
         ' case, so COLWIDTH also hits.
-        If nLtagLen = CInt(8) And Strnicmp(sTag, "colwidth", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 8 And Strnicmp(sTag, "colwidth", CShort(nLtagLen)) = 0 Then
           wRet = TAG_COLWIDTH
           Return wRet
         End If
       ElseIf ch = "f" Then
-        If nLtagLen = CInt(6) And Strnicmp(sTag, "fotter", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 6 And Strnicmp(sTag, "fotter", CShort(nLtagLen)) = 0 Then
           wRet = TAG_FOTTER
           Return wRet
         End If
       ElseIf ch = "h" Then
-        If nLtagLen = CInt(6) And Strnicmp(sTag, "header", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 6 And Strnicmp(sTag, "header", CShort(nLtagLen)) = 0 Then
           wRet = TAG_HEADER
           Return wRet
         End If
       ElseIf ch = "l" Then
-        If nLtagLen = CInt(4) And Strnicmp(sTag, "loop", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 4 And Strnicmp(sTag, "loop", CShort(nLtagLen)) = 0 Then
           wRet = TAG_LOOP
           Return wRet
         End If
       ElseIf ch = "s" Then
-        If nLtagLen = CInt(3) And Strnicmp(sTag, "sub", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 3 And Strnicmp(sTag, "sub", CShort(nLtagLen)) = 0 Then
           wRet = TAG_SUB
           Return wRet
-        ElseIf nLtagLen = CInt(3) And Strnicmp(sTag, "sup", CShort(nLtagLen)) = 0 Then
+        ElseIf nLtagLen = 3 And Strnicmp(sTag, "sup", CShort(nLtagLen)) = 0 Then
           wRet = TAG_SUP
           Return wRet
         End If
       ElseIf ch = "t" Then
-        If nLtagLen = CInt(2) Then
+        If nLtagLen = 2 Then
           If Strnicmp(sTag, "td", CShort(nLtagLen)) = 0 Then
             wRet = TAG_TD
             Return wRet
@@ -403,25 +403,25 @@ Public Class mdlTools
             wRet = TAG_TL
             Return wRet
           End If
-        ElseIf nLtagLen = CInt(3) Then
+        ElseIf nLtagLen = 3 Then
           If Strnicmp(sTag, "toh", CShort(nLtagLen)) = 0 Then
             wRet = TAG_TOH
             Return wRet
-          ElseIf nLtagLen = CInt(3) And Strnicmp(sTag, "tof", CShort(nLtagLen)) = 0 Then
+          ElseIf nLtagLen = 3 And Strnicmp(sTag, "tof", CShort(nLtagLen)) = 0 Then
             wRet = TAG_TOF
             Return wRet
           End If
-        ElseIf nLtagLen = CInt(5) Then
+        ElseIf nLtagLen = 5 Then
           If Strnicmp(sTag, "table", CShort(nLtagLen)) = 0 Then
             wRet = TAG_TABLE
             Return wRet
           End If
         End If
       ElseIf ch = "u" Then
-        If nLtagLen = CInt(3) And Strnicmp(sTag, "udl", CShort(nLtagLen)) = 0 Then
+        If nLtagLen = 3 And Strnicmp(sTag, "udl", CShort(nLtagLen)) = 0 Then
           wRet = TAG_UDL
           Return wRet
-        ElseIf nLtagLen = CInt(3) And Strnicmp(sTag, "upl", CShort(nLtagLen)) = 0 Then
+        ElseIf nLtagLen = 3 And Strnicmp(sTag, "upl", CShort(nLtagLen)) = 0 Then
           wRet = TAG_UPL
           Return wRet
         End If
