@@ -447,9 +447,7 @@ Public Class mdlTools
   Public Shared Function Strnicmp(ByVal String1 As String, _
     ByVal String2 As String, _
     ByVal nLen As Short) As Short
-    Dim mStr As String
-    mStr = String1.Substring(0, nLen)
-    Return CType(String.Compare(mStr, String2, StringComparison.CurrentCultureIgnoreCase), Short)
+    Return CType(String.Compare(String1.Substring(0, nLen), String2, StringComparison.CurrentCultureIgnoreCase), Short)
   End Function
   Public Shared Sub Swap(ByRef a As Object, ByRef b As Object)
     Dim temp As Object

@@ -228,9 +228,7 @@ L0:
         fs.Close()
 
         ' ImageオブジェクトにStreamを指定して生成
-        Dim img As System.Drawing.Image = Drawing.Image.FromStream(ms) ''20140422
-
-        Return img
+        Return Drawing.Image.FromStream(ms) ''20140422
     End Function
 
     ''' <summary>
