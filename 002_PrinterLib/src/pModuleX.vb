@@ -238,36 +238,36 @@ L0:
     ''' </summary>
     Public Shared Function GetImgFileName(ByVal strImgTag As String) As String
         Dim i As Integer
-        Dim cWord As String, iPos As Integer, cDelim As String
+        Dim cDelim As String, iPos As Integer, ch As String
         Dim fullPicFileName As String
 
         ' Adding 1 makes iPos the 1-based position of "=". It is 0 when there is none, and the
         ' scan then starts at the first character.
         iPos = strImgTag.IndexOf("=", StringComparison.CurrentCultureIgnoreCase) + 1
 
-        cWord = ""
+        cDelim = ""
         fullPicFileName = ""
         ' i is 1-based, hence Substring(i - 1). The loop ends one short of the string's length, so
         ' the last character, usually ">", is never read.
         For i = iPos + 1 To Len(strImgTag) - 1
-            cDelim = strImgTag.Substring(i - 1, 1)
+            ch = strImgTag.Substring(i - 1, 1)
             ' Leading white space is skipped. The first other character decides the closing
             ' delimiter: a double quote, or otherwise Chr(44), a comma, and then it is the name's first
             ' character.
-            If cWord = "" Then 'NULLSTRING THEN
-                If mdlTools.IsWhite(cDelim) = False Then
-                    If cDelim = Chr(34) Then
-                        cWord = Chr(34)
+            If cDelim = "" Then 'NULLSTRING THEN
+                If mdlTools.IsWhite(ch) = False Then
+                    If ch = Chr(34) Then
+                        cDelim = Chr(34)
                     Else
-                        cWord = Chr(44)
-                        fullPicFileName = cDelim
+                        cDelim = Chr(44)
+                        fullPicFileName = ch
                     End If
                 End If
             Else
-                If cWord <> cDelim Then
-                    fullPicFileName = fullPicFileName + cDelim
+                If cDelim <> ch Then
+                    fullPicFileName = fullPicFileName + ch
                 Else
-                    If cWord = cDelim Then Exit For
+                    If cDelim = ch Then Exit For
                 End If
             End If
         Next
