@@ -820,7 +820,7 @@ L0:
         End If
 
         'Fモード別処理
-        If g_nRunMode = -1 Then
+        If g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
             ' -1 opens the preview without a document, with the base font fixed at 10.5.
             BaseFontSizeConst = 10.5        'F $設定読み込み時は10.5
             BaseFontSize = BaseFontSizeConst        'F  @文字コントロール時の固定値
@@ -1072,7 +1072,7 @@ L0:
             strPrnDir = ""
         End If
 
-        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = -1 Then
+        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
             strTmpDir = GetTempPath()
             g_strPrnFile = strTmpDir + Path.GetFileName(g_strPrnFile)
             'T[03/02/10 165]
@@ -1081,7 +1081,7 @@ L0:
 
         FreeNum = FreeFile()
         FileOpen(FreeNum, strBuf, OpenMode.Input)
-        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = -1 Then
+        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
             FreeNumPrn = FreeFile()
             FileOpen(FreeNumPrn, g_strPrnFile, OpenMode.Output)
         End If
@@ -1093,7 +1093,7 @@ L0:
         While Not EOF(FreeNum)
             'F一行追加する
             mtTxtCtrl.buf.Add(LineInput(FreeNum))
-            If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = -1 Then
+            If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
                 nSTPos = mtTxtCtrl.buf(nLine).IndexOf("<img", StringComparison.CurrentCultureIgnoreCase) + 1
                 If nSTPos > 0 Then
                     nETPos = mtTxtCtrl.buf(nLine).IndexOf(">", nSTPos - 1 + 1, StringComparison.CurrentCultureIgnoreCase) + 1
@@ -1118,7 +1118,7 @@ L0:
         ' nothing.
         mtTxtCtrl.n = nLine - 1
 
-        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = -1 Then
+        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
             FileClose(FreeNumPrn)
         End If
         FileClose(FreeNum)
@@ -1126,7 +1126,7 @@ L0:
         ' True only when a temp copy was made. AppExit and DocumentOpen use it to decide whether
         ' to delete that folder.
         g_bFirstTime = False
-        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = -1 Then
+        If g_nRunMode = ENUM_RUNMODE.runmodePreview Or g_nRunMode = ENUM_RUNMODE.runmodePrint Or g_nRunMode = ENUM_RUNMODE.runmodeSingleProc Then
             g_bFirstTime = True
         End If
     End Sub
