@@ -364,7 +364,7 @@ Friend Class Form3
             nRunMode = g_nRunMode
             'Word出力する文書名を設定する
             Dim tmpstr As String
-            tmpstr = OnExport(dlgFile, 3)
+            tmpstr = OnExport(dlgFile, ENUM_SAVEMODE.savemodeWord)
             strWordFile = tmpstr
             ' With no file name, the saved run mode is restored and the dialog stays open. The
             ' globals are not touched because GetData has not run yet.
@@ -378,7 +378,7 @@ Friend Class Form3
             '変換出力指定がExcel文書のとき
             nRunMode = g_nRunMode
             Dim tmpstr As String
-            tmpstr = OnExport(dlgFile, 7)
+            tmpstr = OnExport(dlgFile, ENUM_SAVEMODE.Excel_Xlxs)
             strXlsFile = tmpstr
             If strXlsFile = "" OrElse System.IO.Path.GetFileNameWithoutExtension(strXlsFile) = "" Then 'ファイル名ブランクのとき出力しない
                 g_nRunMode = nRunMode

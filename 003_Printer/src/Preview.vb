@@ -520,7 +520,7 @@ Friend Class Preview
         Dim strpath As String
         Dim conv_ver As Short = mdlDefines.gc_ConvVerNo
 
-        strpath = OnExport(dlgFileSave, 0)
+        strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.savemodeHtml)
         ' An empty path means the dialog was cancelled.
         If strpath = "" Then Exit Sub
 
@@ -565,7 +565,7 @@ Friend Class Preview
         Dim strpath As String
         Dim conv_ver As Short = mdlDefines.gc_ConvVerNo
 
-        strpath = OnExport(dlgFileSave, 1)
+        strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.savemodePdf)
         If strpath <> "" Then
             ' Rejects a name that is only an extension, such as ".pdf".
             If Path.GetFileNameWithoutExtension(strpath) = "" Then Exit Sub
@@ -580,9 +580,9 @@ Friend Class Preview
         ' The dialog index depends on the current file type. Nothing is written unless the chosen
         ' name ends in .prn.
         If g_nPrnFileType = ENUM_FILETYPE.PRNFILE Then
-            strpath = OnExport(dlgFileSave, 4)
+            strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.savemodeJss)
         Else
-            strpath = OnExport(dlgFileSave, 5)
+            strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.savemodeEdit)
         End If
 
         If strpath <> "" Then
@@ -600,7 +600,7 @@ Friend Class Preview
         Dim conv_ver As Short = mdlDefines.gc_ConvVerNo
         Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder
 
-        strpath = OnExport(dlgFileSave, 7)
+        strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.Excel_Xlxs)
         If strpath <> "" Then
             If Path.GetFileNameWithoutExtension(strpath) = "" Then Exit Sub
             ConnectXlsConv(conv_ver, strpath, 0)
@@ -618,7 +618,7 @@ Friend Class Preview
 
         Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder()
 
-        strpath = OnExport(dlgFileSave, 3)
+        strpath = OnExport(dlgFileSave, ENUM_SAVEMODE.savemodeWord)
         If strpath <> "" Then
             If Path.GetFileNameWithoutExtension(strpath) = "" Then Exit Sub
             ConnectConverter(ENUM_RUNMODE.WORDMODE, conv_ver, strpath, 0)
