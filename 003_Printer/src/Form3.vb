@@ -363,9 +363,7 @@ Friend Class Form3
             '変換出力指定がWord文書のとき
             nRunMode = g_nRunMode
             'Word出力する文書名を設定する
-            Dim tmpstr As String
-            tmpstr = OnExport(dlgFile, ENUM_SAVEMODE.savemodeWord)
-            strWordFile = tmpstr
+            strWordFile = OnExport(dlgFile, ENUM_SAVEMODE.savemodeWord)
             ' With no file name, the saved run mode is restored and the dialog stays open. The
             ' globals are not touched because GetData has not run yet.
             If strWordFile = "" OrElse System.IO.Path.GetFileNameWithoutExtension(strWordFile) = "" Then 'ファイル名ブランクのとき出力しない
@@ -377,9 +375,7 @@ Friend Class Form3
         ElseIf OptionExcel.Checked Then
             '変換出力指定がExcel文書のとき
             nRunMode = g_nRunMode
-            Dim tmpstr As String
-            tmpstr = OnExport(dlgFile, ENUM_SAVEMODE.Excel_Xlxs)
-            strXlsFile = tmpstr
+            strXlsFile = OnExport(dlgFile, ENUM_SAVEMODE.Excel_Xlxs)
             If strXlsFile = "" OrElse System.IO.Path.GetFileNameWithoutExtension(strXlsFile) = "" Then 'ファイル名ブランクのとき出力しない
                 g_nRunMode = nRunMode
                 Exit Sub

@@ -237,10 +237,9 @@ Friend Class Preview
             End With
 
             ' 見た目に枠をつける
-            Dim rtoc = m_Toc
             ' BreakAfter stays None while measuring so that the scratch page count covers only the
             ' TOC itself.
-            With rtoc
+            With m_Toc
                 .Width = New Unit("95%")
                 .BreakAfter = BreakEnum.None
                 .Style.Font = New Font(mtPageStyle.BaseFont, CSng(BaseFontSizeConst))
@@ -287,10 +286,9 @@ Friend Class Preview
                 .Insert(2, m_Toc)
             End With
             With wnd.c1PrintDocument1
-                Dim brc = .Body.Children
                 ' Inserting at index 0 puts the TOC before all body content, so Body.Children(1)
                 ' becomes the first body object.
-                brc.Insert(0, area)
+                .Body.Children.Insert(0, area)
             End With
         End If
 
@@ -860,8 +858,7 @@ Friend Class Preview
             .Insert(2, t4)
         End With
         With frmPreview.c1PrintDocument1
-            Dim brc = .Body.Children
-            brc.Insert(0, area)
+            .Body.Children.Insert(0, area)
         End With
 
         g_strFontNmCover = cvr.FontName
