@@ -217,8 +217,8 @@ Friend Class Preview
             End If
         End If
 
-        Dim afterCoverPageCount As Integer = 0
         Dim tocPageCount As Integer = 0
+        Dim coverPageCount As Integer = 0
 
         ' 每回比較するとその度にスクロールバーのリセットが発生するため比較は一回に抑え，
         ' 全てを DocFlush と DocGenerateAll に任せる
@@ -269,7 +269,7 @@ Friend Class Preview
                 .Add(m_Toc)
             End With
             doc.Generate()
-            afterCoverPageCount = doc.Pages.Count
+            tocPageCount = doc.Pages.Count
             ' Detaches rt and m_Toc from the scratch document before they are reused in area
             ' below.
             doc.Body.Children.Clear()
@@ -294,7 +294,7 @@ Friend Class Preview
 
         ' The first argument is always 0 here. The second is the measured TOC page count, or 0
         ' when no TOC was built.
-        PageNumberHandring(tocPageCount, afterCoverPageCount)
+        PageNumberHandring(coverPageCount, tocPageCount)
 
         ' すべてのページをジェネレートする
         With wnd.c1PrintDocument1
