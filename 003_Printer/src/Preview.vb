@@ -226,7 +226,7 @@ Friend Class Preview
         Module1.DocFlush(wnd.c1PrintDocument1, False)
 
         ' 目次ページの作成
-        If (mtPageStyle.bToc = True) And (CType(m_Toc, RenderObject).Children.Count > 0) Then
+        If (mtPageStyle.bToc = True) And (m_Toc.Children.Count > 0) Then
             ' Body に 目次用 RenderObject（見出し，本文，目次ツリー）を登録してからジェネレートすることで，
             ' 設定した持ちの PageSettings などのプロパティを C1PrintDocument.Body が管理する Render 要素に伝播させる
             ' （この手段を使わないと，"デフォルトの構造を継承された Render 要素" に対して設定を行われるため，
