@@ -276,7 +276,7 @@ Friend Class Form3
         cmbPageNoPos.Enabled = bEnable
         ' Index 4 is the fifth list entry, bottom-centre. Used only when nothing is selected yet.
         If cmbPageNoPos.SelectedIndex = -1 Then
-            cmbPageNoPos.SelectedIndex = 4 'Defaultは下-中央
+            cmbPageNoPos.SelectedIndex = ENUM_PAGENUMPOS.pagenumBtmCenter 'Defaultは下-中央
         End If
 
         ' Row spacing, and font size below, stay enabled for Word and are disabled only for Excel.

@@ -1410,7 +1410,7 @@ L0:
         g_nTableLineSpace = cReg.GetProfileInt(REG_SETTINGSECTION, REG_LINESPACE, ENUM_LINESPACE.linespcNarrow)
 
         g_nPageNum = cReg.GetProfileInt(REG_SETTINGSECTION, REG_PAGENUM, 1)
-        g_nPageNumPos = cReg.GetProfileInt(REG_SETTINGSECTION, REG_PAGENUMPOS, 4)
+        g_nPageNumPos = cReg.GetProfileInt(REG_SETTINGSECTION, REG_PAGENUMPOS, ENUM_PAGENUMPOS.pagenumBtmCenter)
         g_nLeftMargin = cReg.GetProfileInt(REG_SETTINGSECTION, REG_LEFTMARGIN, 20)
         g_nToc = cReg.GetProfileInt(REG_SETTINGSECTION, REG_TOC, 1)
         g_nSection = cReg.GetProfileInt(REG_SETTINGSECTION, REG_SECTION, 1)
