@@ -403,17 +403,17 @@ Friend Class Preview
             ' Only codes 8 to 13 are mapped. Any other value keeps the default PaperKind of the
             ' new C1PageSettings.
             Select Case mtPageStyle.PaperSize
-                Case 8
+                Case Vs8PageSize.pprA3
                     .PaperKind = Printing.PaperKind.A3
-                Case 9
+                Case Vs8PageSize.pprA4
                     .PaperKind = Printing.PaperKind.A4
-                Case 10
+                Case Vs8PageSize.pprA4Small
                     .PaperKind = Printing.PaperKind.A4Small
-                Case 11
+                Case Vs8PageSize.pprA5
                     .PaperKind = Printing.PaperKind.A5
-                Case 12
+                Case Vs8PageSize.pprB4
                     .PaperKind = Printing.PaperKind.B4
-                Case 13
+                Case Vs8PageSize.pprB5
                     .PaperKind = Printing.PaperKind.B5
             End Select
 

@@ -1259,7 +1259,7 @@ L0:
         Next n
         ' An absent or zero size falls back to 9.
         If PaperSize = 0 Then
-            PaperSize = 9
+            PaperSize = Vs8PageSize.pprA4
         End If
         bOrient = False
         For n = 0 To mtTxtCtrl.n
