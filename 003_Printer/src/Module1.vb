@@ -3512,10 +3512,10 @@ Partial Module Module1
                     ss2.PageUnit = GraphicsUnit.Point
             End Select
 
-            Dim yunohuto As StringFormat = New StringFormat
-            yunohuto.Alignment = StringAlignment.Near
-            yunohuto.LineAlignment = StringAlignment.Center
-            yunohuto.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoClip
+            Dim sfMeasure As StringFormat = New StringFormat
+            sfMeasure.Alignment = StringAlignment.Near
+            sfMeasure.LineAlignment = StringAlignment.Center
+            sfMeasure.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoClip
 
             Dim strMS As String
             Dim tMS As SizeF
@@ -3525,7 +3525,7 @@ Partial Module Module1
             For wOneChar = 0 To ss.Length - 1
                 strMS = ss.Substring(wOneChar, 1)
                 ' The layout width of 9999 keeps a single character from ever wrapping.
-                tMS = ss2.MeasureString(strMS, EmsFont, 9999, yunohuto)
+                tMS = ss2.MeasureString(strMS, EmsFont, 9999, sfMeasure)
                 dblMS = 0
                 If myEnc.GetByteCount(strMS) = 1 Then
                     dblMS = g_BaseTextSize.Width * (tMS.Width / g_BaseGrpTextSize.Width)
