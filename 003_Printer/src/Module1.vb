@@ -3499,17 +3499,17 @@ Partial Module Module1
             Dim EmsFont As Font = New System.Drawing.Font(sFontName, dFontSize)
             ' 計測環境と同じものを使用
 
-            Dim ss2 As Graphics = mdlMain.frmPreview.CreateGraphics()
+            Dim grMeasure As Graphics = mdlMain.frmPreview.CreateGraphics()
 
             Select Case mdlMain.frmPreview.c1PrintDocument1.DefaultUnit
                 Case UnitTypeEnum.Mm
-                    ss2.PageUnit = GraphicsUnit.Millimeter
+                    grMeasure.PageUnit = GraphicsUnit.Millimeter
                 Case UnitTypeEnum.Inch
-                    ss2.PageUnit = GraphicsUnit.Inch
+                    grMeasure.PageUnit = GraphicsUnit.Inch
                 Case UnitTypeEnum.Pixel
-                    ss2.PageUnit = GraphicsUnit.Pixel
+                    grMeasure.PageUnit = GraphicsUnit.Pixel
                 Case UnitTypeEnum.Point
-                    ss2.PageUnit = GraphicsUnit.Point
+                    grMeasure.PageUnit = GraphicsUnit.Point
             End Select
 
             Dim sfMeasure As StringFormat = New StringFormat
@@ -3525,7 +3525,7 @@ Partial Module Module1
             For wOneChar = 0 To ss.Length - 1
                 strMS = ss.Substring(wOneChar, 1)
                 ' The layout width of 9999 keeps a single character from ever wrapping.
-                tMS = ss2.MeasureString(strMS, EmsFont, 9999, sfMeasure)
+                tMS = grMeasure.MeasureString(strMS, EmsFont, 9999, sfMeasure)
                 dblMS = 0
                 If myEnc.GetByteCount(strMS) = 1 Then
                     dblMS = g_BaseTextSize.Width * (tMS.Width / g_BaseGrpTextSize.Width)
@@ -3534,7 +3534,7 @@ Partial Module Module1
                 End If
                 wTotal = wTotal + dblMS
             Next wOneChar
-            ss2.Dispose()
+            grMeasure.Dispose()
 
         End If
 
@@ -3544,23 +3544,23 @@ Partial Module Module1
     'テキスト文字の高さの計測
     Public Function GetTextHeght(ByVal ss As String, ByVal sFontName As String, ByVal dFontSize As Double) As Double
         Dim EmsFont As Font = New System.Drawing.Font(sFontName, dFontSize)
-        Dim ss2 As Graphics = mdlMain.frmPreview.CreateGraphics()
+        Dim grMeasure As Graphics = mdlMain.frmPreview.CreateGraphics()
 
         Select Case mdlMain.frmPreview.c1PrintDocument1.DefaultUnit
             Case UnitTypeEnum.Mm
-                ss2.PageUnit = GraphicsUnit.Millimeter
+                grMeasure.PageUnit = GraphicsUnit.Millimeter
             Case UnitTypeEnum.Inch
-                ss2.PageUnit = GraphicsUnit.Inch
+                grMeasure.PageUnit = GraphicsUnit.Inch
             Case UnitTypeEnum.Pixel
-                ss2.PageUnit = GraphicsUnit.Pixel
+                grMeasure.PageUnit = GraphicsUnit.Pixel
             Case UnitTypeEnum.Point
-                ss2.PageUnit = GraphicsUnit.Point
+                grMeasure.PageUnit = GraphicsUnit.Point
         End Select
 
-        Dim sz As SizeF = ss2.MeasureString(ss, EmsFont)
+        Dim sz As SizeF = grMeasure.MeasureString(ss, EmsFont)
         ' The height of the whole string is scaled against the height of the "0" reference.
         Dim wTotal As Double = g_BaseTextSize.Height * (sz.Height / g_BaseGrpTextSize.Height)
-        ss2.Dispose()
+        grMeasure.Dispose()
         Return wTotal
     End Function
 
