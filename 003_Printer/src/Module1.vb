@@ -1490,24 +1490,24 @@ Partial Module Module1
     End Sub
 
     Private Function txtWidPro(ByVal Row As Short, ByVal Column As Short, ByRef BoxD As String(,)) As Integer
-        Dim txtHght As Double = 0
+        Dim txtWid As Double = 0
         Dim WstrGyo As String
         Dim i As Short
 
-        txtHght = 0
+        txtWid = 0
         ' Finds the widest text among rows 1 to Row of the column, skipping <LINE> markers and
         ' tags. The result is rounded to Integer by the return type.
         For i = 1 To Row
             If BoxD(i, Column) <> "<LINE>" Then
                 WstrGyo = GetCtrlCutMoji(BoxD(i, Column))
-                Dim cgh As Double = GetTextWidth(WstrGyo, mtPageStyle.BaseFont, BaseFontSize)
-                If cgh > txtHght Then
-                    txtHght = cgh
+                Dim wWid As Double = GetTextWidth(WstrGyo, mtPageStyle.BaseFont, BaseFontSize)
+                If wWid > txtWid Then
+                    txtWid = wWid
                 End If
             End If
         Next
 
-        Return txtHght
+        Return txtWid
     End Function
 
     Public Sub DrwAlignOut()
