@@ -1051,8 +1051,8 @@ Partial Module Module1
     '   返値:  トウイップス数                                                 '
     '   来歴:  97/03/19                                                       '
     '--------------------------------------------------------------------------'
-    Public Function GetPtToTs(ByRef Xtwips As Object) As Object
-        GetPtToTs = (Xtwips * InTWIPS) / InPOINT
+    Public Function GetPtToTs(ByRef Xpoint As Object) As Object
+        GetPtToTs = (Xpoint * InTWIPS) / InPOINT
     End Function
 
     '--<GetTsToPt>-------------------------------------------------------------'
@@ -1060,8 +1060,8 @@ Partial Module Module1
     '   返値:  ポイント数                                                     '
     '   来歴:  97/03/20                                                       '
     '--------------------------------------------------------------------------'
-    Public Function GetTsToPt(ByRef Xpoint As Object) As Object
-        GetTsToPt = (Xpoint * InPOINT) / InTWIPS
+    Public Function GetTsToPt(ByRef Xtwips As Object) As Object
+        GetTsToPt = (Xtwips * InPOINT) / InTWIPS
     End Function
 
     '<Headng>-------------------------------------------------------------------'
