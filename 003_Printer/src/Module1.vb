@@ -104,7 +104,7 @@ Partial Module Module1
         Dim MojiPos As Integer  '－＞操作コントロールの位置
         Dim SeekHead As String  '－＞検索する登録の始まりコントロール
         Dim SeekEnd As String   '－＞検索する登録の終わりコントロール
-        Dim HFfont() As String  '－＞ブロック出力
+        Dim HFmoji() As String  '－＞ブロック出力
         Dim i As Integer
 
         HFstyle = ""
@@ -118,7 +118,7 @@ Partial Module Module1
 
         ' There are three slots: left, center and right. A slot that is not given stays
         ' Nothing and joins as empty, so a CENTER-only block gives "|text|".
-        ReDim HFfont(2)
+        ReDim HFmoji(2)
         For i = 0 To mtTxtCtrl.n
             WstrGyo = UCase(mtTxtCtrl.buf(i))
             MojiPos = WstrGyo.IndexOf("<") + 1
@@ -145,24 +145,24 @@ Partial Module Module1
                         strEndWord = "</LEFT>"
                         strWrk = GetCtrlVal(WstrGyo, strStartWord, strEndWord)
                         If strWrk <> "" Then
-                            HFfont(0) = HedFotMojiPro(strWrk)
+                            HFmoji(0) = HedFotMojiPro(strWrk)
                         End If
                         strStartWord = "<CENTER>"
                         strEndWord = "</CENTER>"
                         strWrk = GetCtrlVal(WstrGyo, strStartWord, strEndWord)
                         If strWrk <> "" Then
-                            HFfont(1) = HedFotMojiPro(strWrk)
+                            HFmoji(1) = HedFotMojiPro(strWrk)
                         End If
                         strStartWord = "<RIGHT>"
                         strEndWord = "</RIGHT>"
                         strWrk = GetCtrlVal(WstrGyo, strStartWord, strEndWord)
                         If strWrk <> "" Then
-                            HFfont(2) = HedFotMojiPro(strWrk)
+                            HFmoji(2) = HedFotMojiPro(strWrk)
                         End If
 
                         wsw = wsw + 1
                     End While
-                    HFstyle = HFfont(0) & "|" & HFfont(1) & "|" & HFfont(2)
+                    HFstyle = HFmoji(0) & "|" & HFmoji(1) & "|" & HFmoji(2)
                     ' Only the first matching block in the buffer is used.
                     Exit Sub
                 End If
