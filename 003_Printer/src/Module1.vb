@@ -303,7 +303,7 @@ Partial Module Module1
         Dim strAttr As String
         Dim strValue As String = ""
         Dim strImagePath As String
-        Dim strImageFileName As String
+        Dim strImageDir As String
         Dim strImagePathBitMap As String = ""
         Dim dblWidth As Double = 0
         Dim nHeight As Integer
@@ -380,21 +380,21 @@ Partial Module Module1
         ' backslash, the file is looked for in the print file's folder, with a trailing
         ' backslash added if missing; for example, folder DOCS and A.EMF give DOCS\A.EMF.
         If strImagePath.IndexOf("\") >= 0 Then
-            strImageFileName = Path.GetDirectoryName(strImagePath)
+            strImageDir = Path.GetDirectoryName(strImagePath)
             strImagePathBitMap = Path.GetFileName(strImagePath)
         Else
-            strImageFileName = ""
+            strImageDir = ""
             strImagePathBitMap = strImagePath
         End If
-        If strImageFileName = "" Then
-            strImageFileName = g_strPrnFilePath
-            If strImageFileName.Substring(strImageFileName.Length - 1, 1) <> "\" Then
-                strImageFileName = strImageFileName & "\"
+        If strImageDir = "" Then
+            strImageDir = g_strPrnFilePath
+            If strImageDir.Substring(strImageDir.Length - 1, 1) <> "\" Then
+                strImageDir = strImageDir & "\"
             End If
         End If   'ローカルパスが設定されていないなら、プリントファイルのパスを設定
-        strImagePath = strImageFileName & strImagePathBitMap
+        strImagePath = strImageDir & strImagePathBitMap
         ' タグは大文字にされているので、大文字小文字を区別するファイルシステムでは実際の名前を探す
-        If Not File.Exists(strImagePath) AndAlso Directory.Exists(strImageFileName) Then strImagePath = If(Directory.GetFiles(strImageFileName).FirstOrDefault(Function(f) String.Equals(Path.GetFileName(f), strImagePathBitMap, StringComparison.OrdinalIgnoreCase)), strImagePath)
+        If Not File.Exists(strImagePath) AndAlso Directory.Exists(strImageDir) Then strImagePath = If(Directory.GetFiles(strImageDir).FirstOrDefault(Function(f) String.Equals(Path.GetFileName(f), strImagePathBitMap, StringComparison.OrdinalIgnoreCase)), strImagePath)
 
         ' A missing file or empty name ends the routine without recording an error.
         If strImagePathBitMap = "" Or File.Exists(strImagePath) = False Then
@@ -458,7 +458,7 @@ Partial Module Module1
         '画像設定
         rndImg = New RenderImage
 
-        Dim bImage As Boolean = False
+        Dim bUnsupportedMeta As Boolean = False
 
         Dim img As Image
         img = PrinterLib.PModuleX.CreateImage(strImagePath)
@@ -467,7 +467,7 @@ Partial Module Module1
         ' it and the file really is EMF.
         If lEmfChk <> 0 AndAlso img.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Emf) Then
             'プレビューでEMF画像にエラーが出る問題への対応
-            bImage = IsUnsupportedMetafile(strImagePath)
+            bUnsupportedMeta = IsUnsupportedMetafile(strImagePath)
         End If
 
         Dim imgMetafile As Image
@@ -477,7 +477,7 @@ Partial Module Module1
         ' format are drawn onto a white 16-bit bitmap.
         If img.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Wmf) Then
             imgMetafile = img
-        ElseIf img.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Emf) And lBmp = 0 And Not bImage Then
+        ElseIf img.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Emf) And lBmp = 0 And Not bUnsupportedMeta Then
             Const kPLUSDUAL As System.Drawing.Imaging.EmfType = System.Drawing.Imaging.EmfType.EmfPlusDual
 
             Dim frameRect As RectangleF
@@ -513,7 +513,7 @@ Partial Module Module1
             img.Dispose()
             grRef.Dispose()
             imgMetafile = mf
-        ElseIf bImage Then
+        ElseIf bUnsupportedMeta Then
             '未サポートコマンドがあるEMFは、ビットマップに変換
 
             Dim co_w As Integer
