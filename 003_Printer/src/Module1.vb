@@ -1335,11 +1335,11 @@ Partial Module Module1
         Dim strTarget As String
         Dim strOut As String
         Dim sSeq As String = ""
-        Dim Son As String = ""
-        Dim i As Integer, nEnd As Integer, nStart As Integer
-        Dim nStartBak As Integer, nCurLine As Integer
+        Dim wChar As String = ""
+        Dim i As Integer, nTagPos As Integer, nStart As Integer
+        Dim nStartBak As Integer, nPos As Integer
         Dim nIndent As Integer
-        Dim bDupFlag As Boolean  'True:改行コード
+        Dim bCrLf As Boolean  'True:改行コード
 
         Dim nTxtEnd As Integer
         Dim strTitle As String, sNewTitle As String
@@ -1351,7 +1351,7 @@ Partial Module Module1
         Dim new_s As String
 
         strOut = ""
-        Son = ""
+        wChar = ""
         pt = New ParagraphText
 
         Dim wstr As String
@@ -1374,29 +1374,29 @@ Partial Module Module1
 
         '改行コードと<BR>を取り除く
         wstr = ""
-        nCurLine = 1
-        While nCurLine <= Len(strTarget)
-            Son = strTarget.Substring(nCurLine - 1, 1)
+        nPos = 1
+        While nPos <= Len(strTarget)
+            wChar = strTarget.Substring(nPos - 1, 1)
 
-            bDupFlag = False
+            bCrLf = False
             ' CR and LF characters are dropped from the joined heading.
-            bDupFlag = bDupFlag Or (Asc(Son) = 13)   '改行コードは除く
-            bDupFlag = bDupFlag Or (Asc(Son) = 10)
+            bCrLf = bCrLf Or (Asc(wChar) = 13)   '改行コードは除く
+            bCrLf = bCrLf Or (Asc(wChar) = 10)
 
-            If bDupFlag Then
-                nCurLine = nCurLine + 1
+            If bCrLf Then
+                nPos = nPos + 1
             End If
-            If bDupFlag Then
+            If bCrLf Then
                 Continue While
             End If
 
-            If StrCompLenR(strTarget, nCurLine - 1, "<BR>", StringComparison.CurrentCultureIgnoreCase) = 0 Then
-                nCurLine = nCurLine + 4
+            If StrCompLenR(strTarget, nPos - 1, "<BR>", StringComparison.CurrentCultureIgnoreCase) = 0 Then
+                nPos = nPos + 4
                 Continue While
             End If
 
-            wstr = wstr + Son
-            nCurLine = nCurLine + 1
+            wstr = wstr + wChar
+            nPos = nPos + 1
         End While
 
         strTarget = wstr
@@ -1404,11 +1404,11 @@ Partial Module Module1
         ' The level is the value between the first '=' and '>' in the tag, read with Val,
         ' which takes leading digits only. For example, "<OUTLINE SEC=2>Intro</OUTLINE>" gives
         ' level 2 and the title "Intro".
-        nEnd = strTarget.IndexOf("<OUTLINE", 0, StringComparison.CurrentCultureIgnoreCase) + 1
-        nStart = strTarget.IndexOf(">", nEnd - 1, StringComparison.CurrentCultureIgnoreCase) + 1
+        nTagPos = strTarget.IndexOf("<OUTLINE", 0, StringComparison.CurrentCultureIgnoreCase) + 1
+        nStart = strTarget.IndexOf(">", nTagPos - 1, StringComparison.CurrentCultureIgnoreCase) + 1
         nTxtEnd = strTarget.IndexOf("</OUTLINE>", nStart + 1 - 1, StringComparison.CurrentCultureIgnoreCase) + 1
-        nCurLine = strTarget.IndexOf("=", nEnd - 1, StringComparison.CurrentCultureIgnoreCase) + 1
-        sSeq = strTarget.Substring(nCurLine + 1 - 1, nStart - nCurLine - 1)
+        nPos = strTarget.IndexOf("=", nTagPos - 1, StringComparison.CurrentCultureIgnoreCase) + 1
+        sSeq = strTarget.Substring(nPos + 1 - 1, nStart - nPos - 1)
         nIndent = Val(sSeq)
 
         If nTxtEnd - nStart - 1 >= 0 Then
