@@ -306,17 +306,17 @@ Stat0:
 		token = GetToken(m_strBuf, m_nBufPnt, wStrType, wStrLen, strTD)
 		
 		Select Case token
-			' -3 is skipped and -1 ends the scan. Every other token loops back for the next one.
-			Case -3
+			' WHITESPACE is skipped and ENDDATA ends the scan. Every other token loops back for the next one.
+			Case WHITESPACE
 				GoTo Stat0
-			Case -1
+			Case ENDDATA
 				GoTo Stat1
-			Case 43
+			Case TAG_TABLE
 				If wStrType <> 0 Then
 					SwallowAttributes(m_strBuf, m_nBufPnt)
 					GoTo Stat1
 				End If
-			Case 71
+			Case TAG_COLWIDTH
 				UnGetToken(m_nBufPnt, wStrLen)
 				StrIncPre(m_strBuf, m_nBufPnt)
 				Call ParseColWidthAttr(Width, scol, ecol)
@@ -328,7 +328,7 @@ Stat0:
 				For i = maxi(scol, 0) To mini(ecol, m_nCols - 1)
 					m_fCellWid(i) = Width
 				Next 
-			Case 72
+			Case TAG_TOH
 				UnGetToken(m_nBufPnt, wStrLen)
 				StrIncPre(m_strBuf, m_nBufPnt)
 				Call ParseTohAttr(strTOH, Align, wRow)
@@ -336,7 +336,7 @@ Stat0:
 					m_pOHead(wRow).Value = strTOH
 					m_pOHead(wRow).Align = Align
 				End If
-			Case 73
+			Case TAG_TOF
 				UnGetToken(m_nBufPnt, wStrLen)
 				StrIncPre(m_strBuf, m_nBufPnt)
 				Call ParseTofAttr(strTOF, Align, wRow)
@@ -344,7 +344,7 @@ Stat0:
 					m_pOFott(wRow).Value = strTOF
 					m_pOFott(wRow).Align = Align
 				End If
-			Case 74
+			Case TAG_HEADER
 				SwallowAttributes(m_strBuf, m_nBufPnt)
 				' A nonzero wStrType turns the flag off and zero turns it on. Line tags read while
 				' the flag is on count toward the header span at the end.
@@ -353,16 +353,16 @@ Stat0:
 				Else
 					bHeader = True
 				End If
-			Case 75
+			Case TAG_LOOP
 				SwallowAttributes(m_strBuf, m_nBufPnt)
-			Case 76
+			Case TAG_FOTTER
 				SwallowAttributes(m_strBuf, m_nBufPnt)
 				If wStrType <> 0 Then
 					bFotter = False
 				Else
 					bFotter = True
 				End If
-			Case 77
+			Case TAG_TL
 				UnGetToken(m_nBufPnt, wStrLen)
 				StrIncPre(m_strBuf, m_nBufPnt)
 				Call ParseTlAttr(LineType, srow, scol, erow, ecol)
@@ -374,7 +374,7 @@ Stat0:
 					serow1 = maxi(serow1, maxi(srow, erow))
 				End If
 				Call SetCellLine(LineType, scol, srow, ecol, erow)
-			Case 46
+			Case TAG_TD
 				If wStrType <> 0 Then
 					SwallowAttributes(m_strBuf, m_nBufPnt)
 				Else
