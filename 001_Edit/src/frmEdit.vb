@@ -249,16 +249,16 @@ Public Class frmEdit
 		Dim strTmp As String
 		Dim strFile As String
 		Dim i As Integer
-		Dim sss As String = ""
+		Dim strRoot As String = ""
 		Dim savedir As String = ""
 		Dim curdir As String = ""
 		Dim temp As Integer = 0
 
 		' Relative image paths in the tags resolve against the report folder. ChDir alone does not
 		' switch the current drive, hence ChDrive.
-		sss = System.IO.Path.GetPathRoot(g_strPrnFilePath)
-		ChDir(sss)
-		ChDrive(sss.Substring(0, 1))
+		strRoot = System.IO.Path.GetPathRoot(g_strPrnFilePath)
+		ChDir(strRoot)
+		ChDrive(strRoot.Substring(0, 1))
 		ChDir(g_strPrnFilePath)
 
 		m_ImgList.Clear()
@@ -401,7 +401,7 @@ Public Class frmEdit
 		Dim imgTmp As Image
 		Dim bm As Bitmap
 		Dim g As Graphics
-		Dim sss As String = ""
+		Dim strRoot As String = ""
 		Dim savedir As String = ""
 		Dim temp As Integer = 0
 
@@ -409,8 +409,8 @@ Public Class frmEdit
 			Return
 		End If
 
-		sss = System.IO.Path.GetPathRoot(g_strPrnFilePath)
-		savedir = CurDir(sss.Substring(0, 1))
+		strRoot = System.IO.Path.GetPathRoot(g_strPrnFilePath)
+		savedir = CurDir(strRoot.Substring(0, 1))
 		ChDir(g_strPrnFilePath)
 
 		With vsfGrap
