@@ -479,12 +479,9 @@ Stat1:
 	''' an edge wins. Positions outside the grid are ignored.
 	''' </summary>
 	Private Sub SetCellLineSub(ByVal Row As Integer, ByVal Col As Integer, ByVal spos As String, ByVal LineStyle As ENUM_LINESTYLE)
-		Dim tsu As String
-		
 		If Row >= m_nRows Or Col >= m_nCols Then Exit Sub
 		If Row < 0 Or Col < 0 Then Exit Sub
-		tsu = UCase(spos)
-		Select Case tsu
+		Select Case UCase(spos)
 			Case "U"
 				m_pCell(Row, Col).uLine = LineStyle
 				If Row > 0 Then m_pCell(Row - 1, Col).bLine = LineStyle

@@ -1072,10 +1072,7 @@ Public Class frmTable
             Exit Sub
         End If
 
-        Dim strKey2 As String
-
-        strKey2 = UCase(strKey)
-        Select Case strKey2
+        Select Case UCase(strKey)
             Case "U"
                 m_pCell(nRow, nCol).uLine = nLineStyle
                 If (nRow > 0) Then
