@@ -36,11 +36,11 @@ Friend Class frmEditTool
     ''' clipboard or undo history changes. Find stays enabled in every state.
     ''' </summary>
     Public Sub UpdateWindow(ByRef RtbObj As System.Windows.Forms.RichTextBox)
-        Dim condition As ImportLib.CHARRANGE
+        Dim cr As ImportLib.CHARRANGE
         Dim ret As Integer
-        ret = ImportLib.SendMessage(RtbObj.Handle.ToInt32, ImportLib.EM_EXGETSEL, Nothing, condition)
+        ret = ImportLib.SendMessage(RtbObj.Handle.ToInt32, ImportLib.EM_EXGETSEL, Nothing, cr)
         ' Equal ends mean an empty selection, just a caret, so there is nothing to cut or copy.
-        If condition.cpMin = condition.cpMax Then
+        If cr.cpMin = cr.cpMax Then
             cmdCut.Enabled = False
             cmdCopy.Enabled = False
         Else
