@@ -605,7 +605,7 @@ Public Class frmEdit
 		Dim cr As CHARRANGE
 		Dim nCsrl As Integer
 		Dim nRet As Integer
-		Dim nPos As Integer
+		Dim hWnd As Integer
 
 		nCsrl = SendMessage(rtbEdit.Handle.ToInt32, EM_LINEINDEX, -1, 0)
 		nRet = SendMessage(rtbEdit.Handle.ToInt32, EM_EXGETSEL, 0, cr)
@@ -614,10 +614,10 @@ Public Class frmEdit
 			nRet = SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, cr)
 		End If
 
-		nPos = rtbEdit.Handle.ToInt32
+		hWnd = rtbEdit.Handle.ToInt32
 		' The caret line's start plus its length puts "<BR>" at the end of that line, whatever
 		' column the caret was in.
-		cr.cpMin = nCsrl + SendMessage(nPos, EM_LINELENGTH, -1, 0)
+		cr.cpMin = nCsrl + SendMessage(hWnd, EM_LINELENGTH, -1, 0)
 		cr.cpMax = cr.cpMin
 		nRet = SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, cr)
 
@@ -703,32 +703,32 @@ Public Class frmEdit
 		Dim nCsrl As Integer
 		Dim nFindLine As Integer
 		Dim nRet As Integer
-		Dim nPos As Integer
+		Dim hWnd As Integer
 		Dim sb As New System.Text.StringBuilder
 		Dim strPut As String
 
-		nPos = rtbEdit.Handle.ToInt32
-		Call SendMessage(nPos, EM_EXGETSEL, 0, cr)
+		hWnd = rtbEdit.Handle.ToInt32
+		Call SendMessage(hWnd, EM_EXGETSEL, 0, cr)
 
 		nFindLine = cr.cpMin
 		If cr.cpMin <> cr.cpMax Then
 			cr.cpMax = cr.cpMin
-			nPos = rtbEdit.Handle.ToInt32
-			Call SendMessage(nPos, EM_EXSETSEL, 0, cr)
+			hWnd = rtbEdit.Handle.ToInt32
+			Call SendMessage(hWnd, EM_EXSETSEL, 0, cr)
 		End If
 
-		nPos = rtbEdit.Handle.ToInt32
-		nCsrl = SendMessage(nPos, 1078, 0, nFindLine)
+		hWnd = rtbEdit.Handle.ToInt32
+		nCsrl = SendMessage(hWnd, 1078, 0, nFindLine)
 		If nCsrl > 0 Then
 			nCsrl = nCsrl - 1
 		End If
-		nPos = rtbEdit.Handle.ToInt32
-		nFindLine = SendMessage(nPos, EM_LINEINDEX, nCsrl, 0)
-		nLeng = SendMessage(nPos, EM_LINELENGTH, nFindLine, 0)
+		hWnd = rtbEdit.Handle.ToInt32
+		nFindLine = SendMessage(hWnd, EM_LINEINDEX, nCsrl, 0)
+		nLeng = SendMessage(hWnd, EM_LINELENGTH, nFindLine, 0)
 		c.cpMin = nFindLine + nLeng
 		c.cpMax = nFindLine + nLeng
-		nPos = rtbEdit.Handle.ToInt32
-		nRet = SendMessage(nPos, EM_EXSETSEL, 0, c)
+		hWnd = rtbEdit.Handle.ToInt32
+		nRet = SendMessage(hWnd, EM_EXSETSEL, 0, c)
 
 		With sb
 			.Clear()
