@@ -71,7 +71,7 @@ Public Class frmEdit
 
 		Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXGETSEL, 0, cr)
 		If cr.cpMin <> cr.cpMax Then
-			strSel = New String(Chr(0), CInt(cr.cpMax - cr.cpMin))
+			strSel = New String(Chr(0), cr.cpMax - cr.cpMin)
 			Call SendMessage(rtbEdit.Handle.ToInt32, EM_GETSELTEXT, 0, strSel)
 			' A selection that crosses a line break is not wrapped; an empty tag pair is put at
 			' its start instead.
@@ -152,7 +152,7 @@ Public Class frmEdit
 
 		Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXGETSEL, 0, cr)
 		If cr.cpMin <> cr.cpMax Then
-			strSel = New String(Chr(0), CInt(cr.cpMax - cr.cpMin))
+			strSel = New String(Chr(0), cr.cpMax - cr.cpMin)
 			Call SendMessage(rtbEdit.Handle.ToInt32, EM_GETSELTEXT, 0, strSel)
 			If InStr(1, strSel, vbCr, CompareMethod.Binary) > 0 Then
 				crSave.cpMin = cr.cpMin
