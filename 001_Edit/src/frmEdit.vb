@@ -94,13 +94,11 @@ Public Class frmEdit
 				crSave.cpMin = cr.cpMax
 				crSave.cpMax = cr.cpMax
 				Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, crSave)
-				strPut = strEnTag
-				AddString(strPut)
+				AddString(strEnTag)
 				crSave.cpMin = cr.cpMin
 				crSave.cpMax = cr.cpMin
 				Call SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, crSave)
-				strPut = strStTag
-				AddString(strPut)
+				AddString(strStTag)
 			End If
 		Else
 			With strTmp
@@ -601,7 +599,6 @@ Public Class frmEdit
 	End Sub
 
 	Private Sub mEditTool_InsBR() Handles mEditTool.InsBR
-		Dim strPut As String
 		Dim cr As CHARRANGE
 		Dim nCsrl As Integer
 		Dim nRet As Integer
@@ -621,8 +618,7 @@ Public Class frmEdit
 		cr.cpMax = cr.cpMin
 		nRet = SendMessage(rtbEdit.Handle.ToInt32, EM_EXSETSEL, 0, cr)
 
-		strPut = "<BR>"
-		AddString(strPut)
+		AddString("<BR>")
 		UpDateEditTool()
 	End Sub
 
