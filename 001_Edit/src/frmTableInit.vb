@@ -61,7 +61,6 @@ Friend Class frmTableInit
 	Private Function CreateTableStr() As String
 		Dim sb As New System.Text.StringBuilder
 		Dim s As String
-		Dim strRet As String
 		Dim nLast As Integer
 
 		'** 表の開始 **
@@ -123,11 +122,8 @@ Friend Class frmTableInit
 		'** 表の終了　**
 		With sb
 			.Append("</TABLE>")
-			strRet = .ToString
+			CreateTableStr = .ToString
 		End With
-
-
-		CreateTableStr = strRet
 
 	End Function
 
