@@ -172,16 +172,12 @@ Friend Class frmImgIns
     End Sub
 	
 	Private Sub frmImgIns_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
-
 		' Closing by the user only hides the form, so the caller can still read EndState and the
 		' other properties.
-		If UnloadMode = System.Windows.Forms.CloseReason.UserClosing Then
+		If eventArgs.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
 			' A dialog shown by ShowDialog is only hidden when it closes; hiding it here instead
 			' leaves the editor disabled under Mono.
         End If
-        eventArgs.Cancel = Cancel
     End Sub
 
     Private Sub txtImgFileName_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtImgFileName.KeyPress
