@@ -74,7 +74,7 @@ Friend Class frmImgIns
     Private Sub cmbScale_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles cmbScale.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
         ' Lets through only the digits 0-9, "%" and backspace; any other key is swallowed.
-        If (KeyAscii < 48 Or 57 < KeyAscii) And Not KeyAscii = 37 And Not KeyAscii = 8 Then KeyAscii = 0
+        If (KeyAscii < 48 Or 57 < KeyAscii) And Not KeyAscii = 37 And Not KeyAscii = Keys.Back Then KeyAscii = 0
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
             eventArgs.Handled = True
@@ -182,7 +182,7 @@ Friend Class frmImgIns
 
     Private Sub txtImgFileName_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtImgFileName.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        If KeyAscii = 13 Then
+        If KeyAscii = Keys.Enter Then
             SetImagePreview()
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
